@@ -228,7 +228,7 @@ Class CCSBarQuantities
         XL.EnableEvents = True
     End Sub
 
-    Private Sub UpdateRebarQuantities(ByVal WrkSht As Worksheet, ByVal BridgeLth)
+    Private Sub UpdateRebarQuantities(ByVal WrkSht As Worksheet, ByVal BridgeLth As Object)
         XL.Application.ScreenUpdating = False
         Dim BarMark As String
         Dim cntr, NumDims, Dim1, Dim2, BarQty
@@ -676,7 +676,7 @@ Class CCSBarQuantities
         Return BarLegs
     End Function
 
-    Public Function GetSummaryTableDims(ByVal DimLabel As String, ByVal BridgeLth) As Object
+    Public Function GetSummaryTableDims(ByVal DimLabel As String, ByVal BridgeLth As Object) As Object
         Dim ftPart, qty, DimVal, dimStr As Object
         Dim ParenPos, sSubStr As Object
 
@@ -746,7 +746,7 @@ Class CCSBarQuantities
         Return DimVal
     End Function
 
-    Private Sub PopulateBarLegDims(ByVal WrkSht As Worksheet, BridgeLth)
+    Private Sub PopulateBarLegDims(ByVal WrkSht As Worksheet, BridgeLth As Object)
         Dim BarLegs = New BarLegDims
         Dim arr As Object(,)
         Dim str As Object, VariesFlg, Dim1, Dim2 As Object

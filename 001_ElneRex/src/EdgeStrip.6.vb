@@ -8,7 +8,6 @@ Imports ElneRex.DevelopmentLth
 Partial Public Class EdgeStrip
 
 
-    Private Const WearSurface As Double = 0.00
 
 
     Private Function GetLapLth(ByVal SlabDepth As Double, ByVal BarSpcg As Double,

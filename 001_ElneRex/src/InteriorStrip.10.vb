@@ -8,7 +8,6 @@ Imports System.Math
 Partial Public Class InteriorStrip
 
     'Deck Parameters
-    Const bw = 1.5 '#, ft
 
     ''' <summary>
     ''' Computes bar stress range and fatigue limit at 11 points per span for the bottom bars, then

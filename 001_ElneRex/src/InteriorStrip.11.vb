@@ -2,7 +2,6 @@ Imports Microsoft.Office.Interop.Excel
 Imports System.Math
 
 Partial Public Class InteriorStrip
-    Private Const bw As Double = 1.5
 
     Public Sub LongTermDeflection()
 

@@ -8,7 +8,6 @@ Partial Public Class InteriorStrip
     ''' <summary>
     ''' bw*12 = 18 in, the same strip width used by wstrip and the cracked-section terms.
     ''' </summary>
-    Const bw = 1.5
 
     ''' <summary>
     ''' Finds the top bars that remain at points 1 to 11 of the end span (h = 1) and main span (h =

@@ -5,7 +5,6 @@ Imports UtilityClassLibrary
 Partial Public Class InteriorStrip
 
     ' Slab Strip Design Parameters
-    Const bw As Double = 1.5 'ft.
 
 #Region "Moments"
 

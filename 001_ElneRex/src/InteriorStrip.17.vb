@@ -108,7 +108,7 @@ Partial Public Class InteriorStrip
             ' subtracting the same cut-off distances from the span length. SpanLth has to be read
             ' before these lines.
             SpanLth = .InteriorStrip.Range("SpanLth_Main").Value : a = a_L : a_L = SpanLth - BarLthObj("Top_MS_A")
-            BarNum = .Results.Range("TopBars_MainSpan").Cells(1, 2).value : BarNum = Format(BarNum, 0) : TotalAreaOfSteel = BarPropertiesClass.Area : BarDia = BarPropertiesClass.Dia
+            BarNum = .Results.Range("TopBars_MainSpan").Cells(1, 2).value : BarNum = Strings.Format(BarNum, 0) : TotalAreaOfSteel = BarPropertiesClass.Area : BarDia = BarPropertiesClass.Dia
             d_eff = d - 2.75 - BarDia / 2
             c = -GetPhiMn(18.0, d_eff, TotalAreaOfSteel, 4, 60)
             BarCapacities.Add(GetSegmentCapacity_TopBars(xCoords, MuMinCells, a, a_L, BarNum, TotalAreaOfSteel, c))

@@ -9,7 +9,6 @@ Imports Microsoft.Office.Tools.Ribbon
 
 Partial Public Class InteriorStrip
 
-    Const bw = 1.5      'Breaking Width
 
     Private Sub cboRdwyWidth_Interior_TextChanged(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
         With Globals.Ribbons.Ribbon1

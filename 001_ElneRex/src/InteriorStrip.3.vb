@@ -4,7 +4,6 @@ Imports UtilityClassLibrary
 
 Partial Public Class InteriorStrip
 
-    Const bw As Double = 1.5
 
     ''' <summary>
     ''' Fills BarCutOffs with pier top-bar lengths for the end span and the main span, and LapLths

@@ -4,7 +4,6 @@ Partial Public Class InteriorStrip
 
     'The EXCEL Application and EXCEL Workbook are obtained from the Central Module
 
-    Const bw As Double = 1.5
 
     Public Sub CutOffs_TopBars_Abutment(ByVal BridgeLth As Object, ByRef BarCutOffs As BarCutOffsClass)
 

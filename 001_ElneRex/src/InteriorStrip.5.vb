@@ -2,7 +2,6 @@ Imports Microsoft.Office.Interop.Excel
 Imports UtilityClassLibrary
 
 Partial Public Class InteriorStrip
-    Private Const WearSurface As Double = 0.75
 
     Private Sub GetBarCapacities_TopBars()
         Dim BarProps As BarPropertiesClass

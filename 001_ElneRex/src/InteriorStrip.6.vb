@@ -9,7 +9,6 @@ Partial Public Class InteriorStrip
     ''' bw scales the Mmin_TU and Mmax_TU moments by 1.2 * bw and is also the bottom-bar cover ahead
     ''' of the half diameter. WearSurface is taken off the slab depth in both bar checks.
     ''' </summary>
-    Private Const bw = 1.5, WearSurface = 0.75
 
 
     ''' <summary>

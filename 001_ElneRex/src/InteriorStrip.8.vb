@@ -7,7 +7,6 @@ Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 
 Partial Public Class InteriorStrip
 
-    Const bw As Double = 1.5
     Private Sub CamberDiagram(BarCutOffs As BarCutOffsClass)
 
         'initialize variables

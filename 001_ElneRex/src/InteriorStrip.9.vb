@@ -1,7 +1,6 @@
 Imports Microsoft.Office.Interop.Excel
 
 Partial Public Class InteriorStrip
-    Const bw As Double = 1.5
     '----------------------------------------------------------------------------------------------------------------
     Private Sub CamberDiagram_Old(ActiveWorkbook As Workbook, BarCutOffs As BarCutOffsClass)
         Dim BarSizes As New List(Of Object)

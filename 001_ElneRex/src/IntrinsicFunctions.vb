@@ -136,7 +136,7 @@ Friend Class IntrinsicFunctions
 
 
     End Function
-    Public Shared Function Mux(ByVal xValues As Excel.Range, ByVal yValues As Excel.Range, X) As Double
+    Public Shared Function Mux(ByVal xValues As Excel.Range, ByVal yValues As Excel.Range, X As Object) As Double
 
         Dim ipoint As Integer
 
@@ -229,7 +229,7 @@ Friend Class IntrinsicFunctions
         GetBarProps = BarProps
 
     End Function
-    Public Shared Function BarExtensionLth(ByVal dc, ByVal BarDia, ByVal SpanLth, ByVal BarLocal As BarLocation)
+    Public Shared Function BarExtensionLth(ByVal dc As Object, ByVal BarDia As Object, ByVal SpanLth As Object, ByVal BarLocal As BarLocation)
 
         Dim ExtdLth As Double
 
@@ -341,7 +341,7 @@ Friend Class IntrinsicFunctions
                 RebarDia = 1.41
         End Select
     End Function
-    Public Shared Function DecimalToFeetInches(ByVal DecimalFeet, ByVal RoundTo As RoundToNearest) As String
+    Public Shared Function DecimalToFeetInches(ByVal DecimalFeet As Object, ByVal RoundTo As RoundToNearest) As String
 
         Dim Result As String
 
@@ -602,7 +602,7 @@ Friend Class IntrinsicFunctions
 
 
     End Function
-    Public Shared Function LocateTCOs(ByVal xCoords As Excel.Range, ByVal Mu As Excel.Range, ByVal PhiMn) As List(Of Double)
+    Public Shared Function LocateTCOs(ByVal xCoords As Excel.Range, ByVal Mu As Excel.Range, ByVal PhiMn As Object) As List(Of Double)
 
 
         Dim X1, X2, Y1, Y2 As Double
@@ -641,7 +641,7 @@ Friend Class IntrinsicFunctions
                                                       ByVal Moments As Excel.Range,
                                                       ByVal X1 As Double,
                                                       ByVal X2 As Double,
-                                                      ByVal BarList, ByVal Ast As Double, ByVal PhiMn As Double) As BarCapacitySegment
+                                                      ByVal BarList As Object, ByVal Ast As Double, ByVal PhiMn As Double) As BarCapacitySegment
 
         Dim Mu1 As Double = Mux(Coords, Moments, X1)
         Dim Mu2 As Double = Mux(Coords, Moments, X2)
@@ -697,7 +697,7 @@ Friend Class IntrinsicFunctions
                                                       ByVal Moments As Excel.Range,
                                                       ByVal X1 As Double,
                                                       ByVal X2 As Double,
-                                                      ByVal BarList,
+                                                      ByVal BarList As Object,
                                                       ByVal Ast As Double,
                                                       ByVal PhiMn As Double) As BarCapacitySegment
 
