@@ -31,6 +31,10 @@ Partial Public Class HaunchElevsTaskPane
         ''' an instance.
         ''' </summary>
         Public Shared ReadOnly Property NumColumns As Integer
+            Get
+                Return _NumColumns
+            End Get
+        End Property
 
     End Class
 
