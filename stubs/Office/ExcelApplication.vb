@@ -172,9 +172,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
         Public Function Show(Optional Arg1 As Object = Nothing) As Boolean
             ShownCount += 1
-            If Environment.GetEnvironmentVariable("EXCEL_STANDIN_QUIET") Is Nothing Then
-                System.Windows.Forms.MessageBox.Show("Printing is not available in this stand-in Excel; nothing was printed.", "Print")
-            End If
+            System.Windows.Forms.MessageBox.Show("Printing is not available in this stand-in Excel; nothing was printed.", "Print")
             Return False
         End Function
     End Class
