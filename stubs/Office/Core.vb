@@ -19,6 +19,7 @@ Namespace Microsoft.Office.Core
     Public Enum MsoShapeType
         msoAutoShape = 1
         msoChart = 3
+        msoGroup = 6
         msoPicture = 13
     End Enum
 

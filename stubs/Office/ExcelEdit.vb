@@ -33,7 +33,7 @@ Namespace Microsoft.Office.Interop.Excel
                         Case XlPasteType.xlPasteFormulas
                             If src.HasFormula Then dst.FormulaR1C1 = src.FormulaR1C1 Else WriteCell(dst, ToObject(src))
                         Case XlPasteType.xlPasteValidation
-                            If src.HasDataValidation Then src.CopyTo(dst) : dst.Clear(XLClearOptions.Contents) : dst.Value = src.CachedValue
+                            If src.HasDataValidation Then src.GetDataValidation().AddRange(dst.AsRange())
                         Case Else : src.CopyTo(dst)
                     End Select
                 Next

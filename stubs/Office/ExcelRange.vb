@@ -284,6 +284,8 @@ Namespace Microsoft.Office.Interop.Excel
                     cell.FormulaA1 = s.Substring(1)
                 ElseIf s = "" Then
                     cell.Clear(XLClearOptions.Contents)
+                ElseIf s.StartsWith("'") Then
+                    cell.Value = s.Substring(1)
                 ElseIf Double.TryParse(s, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, d) Then
                     cell.Value = d
                 Else

@@ -93,6 +93,13 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>A picture from a file, placed at the given point.</summary>
         Public Function AddPicture(Filename As String, LinkToFile As Object, SaveWithDocument As Object, Left As Single, Top As Single,
                                    Width As Single, Height As Single) As Shape
+            If Width < 0 OrElse Height < 0 Then
+                ' -1 keeps the picture's own size (pixels at 96 dpi, in points).
+                Using img = System.Drawing.Image.FromFile(Filename)
+                    If Width < 0 Then Width = img.Width * 0.75F
+                    If Height < 0 Then Height = img.Height * 0.75F
+                End Using
+            End If
             Dim s As New Shape(Me, "Picture " & (mList.Count + 1), Microsoft.Office.Core.MsoShapeType.msoPicture) With {
                 .Left = Left, .Top = Top, .Width = Width, .Height = Height, .SourceFile = Filename}
             mList.Add(s)

@@ -173,7 +173,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property ProtectStructure As Boolean
             Get
-                Return mPassword IsNot Nothing
+                Return mPassword IsNot Nothing OrElse XL.IsProtected
             End Get
         End Property
 
@@ -187,6 +187,14 @@ Namespace Microsoft.Office.Interop.Excel
                 Throw New System.Runtime.InteropServices.COMException("The password you supplied is not correct.")
             End If
             mPassword = Nothing
+            ' Protection saved in the file is checked by ClosedXML against its password hash.
+            If XL.IsProtected Then
+                Try
+                    XL.Unprotect(CStr(If(Password, "")))
+                Catch ex As Exception
+                    Throw New System.Runtime.InteropServices.COMException("The password you supplied is not correct.")
+                End Try
+            End If
         End Sub
 
         ''' <summary>Fails, as Excel does, where the workbook's structure is protected.</summary>
