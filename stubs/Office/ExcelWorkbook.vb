@@ -161,7 +161,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Friend Sub SetActiveSheet(sh As Worksheet)
-            If mActiveSheet Is sh Then Return
+            ' A sheet of another workbook brings its workbook to the front, even where it is that one's active sheet.
+            If mActiveSheet Is sh Then Application.ActivateWorkbook(Me) : Return
             mActiveSheet = sh
             Application.ActivateWorkbook(Me)
             Application.OnSheetActivate(sh)
