@@ -54,10 +54,12 @@ Namespace Microsoft.Office.Interop.Excel
             Return True
         End Function
 
-        ''' <summary>Deletes the rows (or cells), shifting the rest up.</summary>
+        ''' <summary>Deletes the rows, columns (or cells), shifting the rest up (or left).</summary>
         Public Function Delete(Optional Shift As Object = Nothing) As Object
             If mKind = Kind.Rows OrElse ColumnCount = MaxColumns Then
                 Worksheet.XL.Rows(Row, LastRow).Delete()
+            ElseIf mKind = Kind.Columns OrElse RowCount = MaxRows Then
+                Worksheet.XL.Columns(Column, LastColumn).Delete()
             ElseIf Shift IsNot Nothing AndAlso CInt(Shift) = XlDeleteShiftDirection.xlShiftToLeft Then
                 XLRange.Delete(XLShiftDeletedCells.ShiftCellsLeft)
             Else

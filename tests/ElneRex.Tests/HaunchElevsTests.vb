@@ -17,16 +17,183 @@ Public Class HaunchElevsTests
         Return Nothing
     End Function
 
+    ''' <summary>The user goes to the DeckCrossSection sheet, where the pane (docked in a shown window, as
+    ''' the host docks it) shows its tabs, and picks a tab page.</summary>
+    Private Shared Sub ShowTab(host As ExcelHost.ExcelHost, pane As HaunchElevsTaskPane, page As TabPage)
+        Sheet(host, "tabDeckCrossSection").Activate()
+        Dim f As New Form
+        f.Controls.Add(pane)
+        f.Show()
+        pane.tabSpansAndBeams.SelectedTab = page
+    End Sub
+
+    Private Shared Function Items(cbo As ComboBox) As String()
+        Return cbo.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray()
+    End Function
+
     <Fact>
     Public Sub OpeningListsSpansAndLinesAndShowsTheGroup()
         Dim host As ExcelHost.ExcelHost = Nothing
         Dim pane = Open(host)
         Assert.True(Globals.Ribbons.Ribbon1.grpHaunchElevs.Visible)
-        Assert.Equal({1, 2}, pane.cboSpanNum.Items.Cast(Of Object).Select(Function(x) CInt(x)).ToArray())
-        Assert.Equal({"Gutter Lt", "Beam 1", "Beam 2", "Beam 3", "Beam 4", "Gutter Rt"}, pane.cboBeamLine.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray())
+        Assert.Equal({"1", "2"}, Items(pane.cboSpanNum))
+        Assert.Equal({"Gutter Lt", "Beam 1", "Beam 2", "Beam 3", "Beam 4", "Gutter Rt"}, Items(pane.cboBeamLine))
         Assert.Equal("C80", pane.lblBeamSize.Text)
         Assert.False(Globals.ThisAddIn.tskHaunchElevs.Visible)
         Globals.Ribbons.Ribbon1.btnViewTaskPane_HaunchElevs.PerformClick()
         Assert.True(Globals.ThisAddIn.tskHaunchElevs.Visible)
     End Sub
+
+    <Fact>
+    Public Sub ReferenceDiagramShowsThePictureForTheActiveSheet()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Open(host)
+        Sheet(host, "tabHaunches").Activate()
+        Using driver As New FormDriver
+            Dim shown As Drawing.Size
+            driver.Answer(Of frmRefereneImages)(Sub(f)
+                                                   shown = f.Size
+                                                   Assert.NotNull(f.BackgroundImage)
+                                                   f.Close()
+                                               End Sub)
+            Globals.Ribbons.Ribbon1.btnViewRefImage.PerformClick()
+            Assert.Equal(New Drawing.Size(1000, 800), shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StandardDeckCrossSectionReplacesTheLines()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        Using driver As New FormDriver
+            driver.Answer(Of frmDeckSectionTemplates)(Sub(f)
+                                                         f.lstDeckSectionTemplates.SelectedIndex = 6
+                                                         f.btnOK.PerformClick()
+                                                     End Sub)
+            driver.AnswerMessage("Yes")
+            Globals.Ribbons.Ribbon1.btnRdwyCrossSectLibrary.PerformClick()
+            Assert.Equal(0, driver.Pending)
+        End Using
+        Assert.Equal({"Gutter Lt", "Beam 1", "Beam 2", "Beam 3", "Beam 4", "Beam 5", "Beam 6", "Gutter Rt"}, Items(pane.cboBeamLine))
+        Dim bl = Sheet(host, "tabInput_BeamLine")
+        Assert.Equal(-22.0, bl.Range("E2").Value)
+        Assert.Equal(-18.3333, bl.Range("E3").Value)
+        Assert.Equal("Gutter Rt", bl.Range("D9").Value)
+    End Sub
+
+    <Fact>
+    Public Sub AddEditAndDeleteSpan()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        Dim span = Sheet(host, "tabInput_Span"), stirrups = Sheet(host, "tabInput_Stirrups")
+        ShowTab(host, pane, pane.tbpgSpansAndBeams)
+        Using driver As New FormDriver
+            ' The skew is checked first: a blank one is refused and the dialog comes back.
+            driver.Answer(Of frmAddSpan)(Sub(f)
+                                            f.cboBeamType.Text = "B"
+                                            f.cboBeamSize.Text = "B50"
+                                            f.txtBeginSta.Text = "101+52.00"
+                                            f.txtNumDivisions.Text = "5"
+                                            f.cboSpanType.Text = "End"
+                                            f.cboDiaphType.Text = "Steel"
+                                            f.txtBeamSpcg.Text = "7"
+                                            f.txtSlabDepth.Text = "8.5"
+                                            f.btnOK.PerformClick()
+                                        End Sub)
+            driver.AnswerMessage("OK")
+            driver.Answer(Of frmAddSpan)(Sub(f)
+                                            f.txtSkew.Text = "10"
+                                            f.btnOK.PerformClick()
+                                        End Sub)
+            pane.btnAddSpan.PerformClick()
+            Assert.Equal(0, driver.Pending)
+            Assert.Contains("Skew", driver.Messages.Single())
+        End Using
+        Assert.Equal({"1", "2", "3"}, Items(pane.cboSpanNum))
+        Assert.Equal(New Object() {3.0, "B", "B50", 50.0, 3.0, "101+52.00", 5.0, 10.0}, CType(span.Range("C4:J4").Value, Object(,)).Cast(Of Object).ToArray())
+        Assert.Equal("Span 3", stirrups.Range("C1").Value)
+        Assert.Equal(6.0, stirrups.Range("C2").Value)
+        Assert.Equal(4.5, stirrups.Range("C8").Value)
+
+        ' Edit span 3: 4 divisions now.
+        Using driver As New FormDriver
+            driver.Answer(Of frmAddSpan)(Sub(f)
+                                            Assert.Equal("B50", f.cboBeamSize.Text)
+                                            f.txtNumDivisions.Text = "4"
+                                            f.btnOK.PerformClick()
+                                        End Sub)
+            pane.btnEditSpan.PerformClick()
+            Assert.Equal(0, driver.Pending)
+        End Using
+        Assert.Equal(4.0, span.Range("I4").Value)
+        Assert.Equal(5.0, stirrups.Range("C2").Value)
+        Assert.Null(stirrups.Range("C8").Value)
+
+        ' Delete span 1: span 2 and 3 move up and are numbered 1 and 2.
+        pane.cboSpanNum.Text = "1"
+        Using driver As New FormDriver
+            driver.AnswerMessage("OK")
+            pane.btnDeleteSpan.PerformClick()
+            Assert.Equal(0, driver.Pending)
+        End Using
+        Assert.Equal({"1", "2"}, Items(pane.cboSpanNum))
+        Assert.Equal(New Object() {1.0, "C70"}, {span.Range("C2").Value, span.Range("E2").Value})
+        Assert.Equal(New Object() {2.0, "B50"}, {span.Range("C3").Value, span.Range("E3").Value})
+        Assert.Equal("Span 2", stirrups.Range("B1").Value)
+        Assert.Equal(5.0, stirrups.Range("B2").Value)
+    End Sub
+
+    <Fact>
+    Public Sub AddEditAndDeleteBeamLine()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        Dim bl = Sheet(host, "tabInput_BeamLine")
+        ShowTab(host, pane, pane.tbpgCrossSections)
+        Using driver As New FormDriver
+            ' An ID already used is refused.
+            driver.Answer(Of frmAddEditBeamLine)(Sub(f)
+                                                    f.txtBeamLineName.Text = "Beam 2"
+                                                    f.txtBeamOffset.Text = "0"
+                                                    f.txtCrossSlope.Text = "0.02"
+                                                    f.txtElevAdjust.Text = "0"
+                                                    f.optSlabOnly.Checked = True
+                                                    f.btnOK.PerformClick()
+                                                End Sub)
+            driver.AnswerMessage("OK")
+            driver.Answer(Of frmAddEditBeamLine)(Sub(f)
+                                                    f.txtBeamLineName.Text = "CL"
+                                                    f.btnOK.PerformClick()
+                                                End Sub)
+            pane.btnAddBeamLine.PerformClick()
+            Assert.Equal(0, driver.Pending)
+            Assert.Contains("already exists", driver.Messages.Single())
+        End Using
+        Assert.Equal({"Gutter Lt", "Beam 1", "Beam 2", "CL", "Beam 3", "Beam 4", "Gutter Rt"}, Items(pane.cboBeamLine))
+        Assert.Equal(New Object() {4.0, "CL", 0.0, 0.02, 2.0}, CType(bl.Range("C5:G5").Value, Object(,)).Cast(Of Object).ToArray())
+
+        ' Edit CL: moved to offset 5, it is placed after Beam 3.
+        pane.cboBeamLine.SelectedIndex = 3
+        Using driver As New FormDriver
+            driver.Answer(Of frmAddEditBeamLine)(Sub(f)
+                                                    Assert.Equal("CL", f.txtBeamLineName.Text)
+                                                    f.txtBeamOffset.Text = "5"
+                                                    f.btnOK.PerformClick()
+                                                End Sub)
+            pane.btnEditBeamLine.PerformClick()
+            Assert.Equal(0, driver.Pending)
+        End Using
+        Assert.Equal({"Gutter Lt", "Beam 1", "Beam 2", "Beam 3", "CL", "Beam 4", "Gutter Rt"}, Items(pane.cboBeamLine))
+        Assert.Equal(5.0, bl.Range("E6").Value)
+
+        ' Delete it.
+        pane.cboBeamLine.SelectedIndex = 4
+        Using driver As New FormDriver
+            driver.AnswerMessage("OK")
+            pane.btnDeleteBeamLine.PerformClick()
+            Assert.Equal(0, driver.Pending)
+        End Using
+        Assert.Equal({"Gutter Lt", "Beam 1", "Beam 2", "Beam 3", "Beam 4", "Gutter Rt"}, Items(pane.cboBeamLine))
+        Assert.Equal("Beam 4", bl.Range("D6").Value)
+    End Sub
+
 End Class
