@@ -251,6 +251,7 @@ Namespace Microsoft.Office.Interop.Excel
         ' ----- values -----
 
         Friend Shared Function ToObject(cell As IXLCell) As Object
+            If WorkbookFunctions.Uses(cell) Then Return WorkbookFunctions.Evaluate(cell)
             Dim v As XLCellValue
             Try
                 v = cell.Value

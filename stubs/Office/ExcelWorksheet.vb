@@ -257,8 +257,11 @@ Namespace Microsoft.Office.Interop.Excel
             Return list
         End Function
 
-        ''' <summary>Adds a name for a block: on the sheet's scope where these are a sheet's names.</summary>
+        ''' <summary>Adds a name for a block: on the sheet's scope where these are a sheet's names. A name
+        ''' already there is replaced, as in Excel.</summary>
         Public Function Add(Name As String, RefersTo As Object) As Name
+            Dim scope = If(mSheet IsNot Nothing, mSheet.XL.DefinedNames, mWb.XL.DefinedNames)
+            If scope.Contains(Name) Then scope.Delete(Name)
             Dim r = TryCast(RefersTo, Range)
             If r Is Nothing Then
                 Dim text = CStr(RefersTo).TrimStart("="c)

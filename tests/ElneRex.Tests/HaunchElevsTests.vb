@@ -27,6 +27,12 @@ Public Class HaunchElevsTests
         pane.tabSpansAndBeams.SelectedTab = page
     End Sub
 
+    ''' <summary>The user picks an item of a combo box.</summary>
+    Private Shared Sub Choose(cbo As ComboBox, index As Integer)
+        cbo.SelectedIndex = index
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbo, {EventArgs.Empty})
+    End Sub
+
     Private Shared Function Items(cbo As ComboBox) As String()
         Return cbo.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray()
     End Function
@@ -196,4 +202,40 @@ Public Class HaunchElevsTests
         Assert.Equal("Beam 4", bl.Range("D6").Value)
     End Sub
 
+    <Fact>
+    Public Sub ChoosingSpanAndLineFillsTheElevationLinesTable()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        Dim dc = Sheet(host, "tabDeckCrossSection")
+        ShowTab(host, pane, pane.tbpgCrossSections)
+        Choose(pane.cboSpanNum, 1)
+        Assert.Equal("C70", pane.lblBeamSize.Text)
+        Choose(pane.cboBeamLine, 1)
+        Assert.Equal("0.0200", pane.lblInput_CrossSlope.Text)
+        For r = 3 To 16
+            Console.WriteLine(String.Join(" | ", Enumerable.Range(1, 8).Select(Function(c) CStr(dc.Cells(r, c).Value))))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub HaunchesDump()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        Dim hs = Sheet(host, "tabHaunches")
+        hs.Activate()
+        For r = 1 To 22
+            Console.WriteLine(String.Join(" | ", Enumerable.Range(2, 19).Select(Function(c) If(TypeOf hs.Cells(r, c).Value Is Runtime.InteropServices.ErrorWrapper, "ERR " & hs.Cells(r, c).Formula, CStr(hs.Cells(r, c).Value)))))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ElevTablesDump()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        Dim et = Sheet(host, "tabElevTables")
+        et.Activate()
+        For r = 1 To 30
+            Console.WriteLine(String.Join(" | ", Enumerable.Range(2, 14).Select(Function(c) CStr(et.Cells(r, c).Value))))
+        Next
+    End Sub
 End Class

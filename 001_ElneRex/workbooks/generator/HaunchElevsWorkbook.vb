@@ -44,8 +44,9 @@ Module HaunchElevsWorkbook
         dc.Cell("A3").Value = "Line ID" : dc.Cell("A4").Value = "Offset" : dc.Cell("A5").Value = "Point"
         AddName(dc, "AnchorCell", "B5")
 
-        ' Haunches: the table (row number column, then 14 columns from AnchorCell), its headings, the
-        ' span values the pane writes, the clearance limits and the bearing inputs.
+        ' Haunches: the table (row number column, then 14 columns from AnchorCell; the pane clears the
+        ' rows below the last point number it finds), its headings, the span values the pane writes,
+        ' the clearance limits and the bearing inputs.
         Dim hs = wb.AddWorksheet("Haunches") : codes(hs.Name) = "tabHaunches"
         For i = 1 To 5
             hs.Cell(i, 2).Value = "Header" & i : AddName(hs, "Header" & i, "B" & i)
@@ -54,11 +55,14 @@ Module HaunchElevsWorkbook
             "BL Haunch Elev.", "Beam Chord Elev.", "Top Beam Elev.", "Haunch (in)", "Haunch + Slab (in)", "Stirrup Ext. (in)",
             "Flange to BOS (in)", "Stirrup to TOS (in)", "Stirrup to BOS (in)")
         AddName(hs, "AnchorCell", "C10")
+        For r = 10 To 20
+            hs.Cell(r, 2).Value = r - 9
+        Next
         Dim values As (String, Object)() = {
             ("SpanNum", 1), ("BeamLine", "Beam 1"), ("ClearanceCriteria", "Design"), ("NumDecimals", 3),
             ("BeamLth", 80), ("BeamHgt", 3.75), ("TopFlangeWidth", 1.333), ("StirrupExt", 4.5), ("SlabDepth", 8),
             ("SpanType", "End"), ("DiaphType", "Concrete"), ("BeamSpcg", 7.5), ("MaxSpcg", 9),
-            ("Haunch_LftBrg", 1.5), ("Haunch_RgtBrg", 1.5), ("BrgHgt_Left", 2), ("BrgHgt_Right", 2),
+            ("Haunch_LftBrg", 1.25), ("Haunch_RgtBrg", 1.25), ("BrgHgt_Left", 2), ("BrgHgt_Right", 2),
             ("CamberAfterLosses", 1.8), ("ImmediateDefl", 0.9), ("PlasticDefl", 0.3), ("wDL", 0.631),
             ("Ec", 4458), ("fc", 6), ("MOI", 125390), ("CrossSlope", 0.02),
             ("CLBrgSta_Left", 10000), ("CLBrgSta_Right", 10080), ("TOSElev_LftBrg", 102.5), ("TOSElev_RgtBrg", 102.9),
@@ -94,9 +98,9 @@ Module HaunchElevsWorkbook
             "Std Stirrup Ext", "Slab Depth", "f'c", "MOI", "Span Type", "Diaph Type", "Beam Spcg", "Haunch Lft Brg",
             "Haunch Rgt Brg", "Brg Hgt Left", "Brg Hgt Right", "Max Spcg", "Top Flange Width")
         Row(sp, 2, 1, "Span 1", "", 1, "C", "C80", 80, 3.75, "100+00.00", 10, 0, 4.5, 8, 6000, 125390, "End", "Concrete", 7.5,
-            1.5, 1.5, 2, 2, 9, 1.333)
+            1.25, 1.25, 2, 2, 9, 1.333)
         Row(sp, 3, 1, "Span 2", "", 2, "C", "C70", 70, 3.75, "100+81.00", 10, 15, 4.5, 8, 6000, 125390, "End", "Concrete", 7.5,
-            1.5, 1.5, 2, 2, 9, 1.333)
+            1.25, 1.25, 2, 2, 9, 1.333)
         AddName(sp, "AnchorCell", "A2")
 
         ' Input_Stirrups: column n is span n: heading, count, then one extension per point.
