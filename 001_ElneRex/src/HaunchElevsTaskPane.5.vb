@@ -29,9 +29,10 @@ Partial Public Class HaunchElevsTaskPane
         For R_Indx = FrstRow To LastRow Step 1
             For C_Indx = FrstCol To LastCol Step 1
                 Rng = WrkSht.Cells(R_Indx, C_Indx)
-                If C_Indx <> LastCol Then
-                    ' In the first two columns the first and last rows and blank cells may hold
-                    ' anything. Only filled middle cells must be numeric.
+                If C_Indx = LastCol Then
+                    ' In the curve length column the first and last rows (blanked on every edit of
+                    ' the table) and blank cells may hold anything. Only filled middle cells must be
+                    ' numeric.
                     If R_Indx = FrstRow OrElse R_Indx = LastRow OrElse Rng.Value Is Nothing Then
                         'bypass this cell
                     Else
@@ -41,8 +42,8 @@ Partial Public Class HaunchElevsTaskPane
                         End If
                     End If
                 Else
-                    ' The third column has no exemptions: every row, first and last included, must
-                    ' hold a number, and a blank fails.
+                    ' The station and elevation columns have no exemptions: every row, first and
+                    ' last included, must hold a number, and a blank fails.
                     If Not IsNumeric(Rng.Value) Or IsNothing(Rng.Value) Then
                         HighlightRange(WrkSht, Rng, ThisColor.CellError)
                         ValidInput = False

@@ -218,6 +218,88 @@ Public Class HaunchElevsTests
     End Sub
 
     <Fact>
+    Public Sub HaunchesBuildsTheTableAndFlagsClearances()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        Dim hs = Sheet(host, "tabHaunches")
+        hs.Activate()
+        Assert.Equal("Span 1 - Beam 1 - C80", hs.Range("Header2").Value)
+        Assert.Equal(11, CInt(hs.Range("B20").Value))
+        ' Haunch at the bearings is the input; at midspan less the net camber (1.78 - 1.04 in), plus the
+        ' rise of the crest curve over the chord (0.033 in).
+        Assert.Equal(1.25, hs.Range("K10").Value, 6)
+        Assert.Equal(0.544, hs.Range("K15").Value, 3)
+        With hs.ChartObjects("Haunch Thickness").Chart.SeriesCollection(1)
+            Assert.Equal("$K$10:$K$20", .Values.Address)
+            Assert.Equal("$C$10:$C$20", .XValues.Address)
+        End With
+        Dim flagged = RGB(255, 199, 206)
+        Assert.NotEqual(flagged, hs.Range("N15").Interior.Color)
+
+        ' Beam line choice rebuilds the table.
+        Choose(pane.cboBeamLine_HaunchTab, 1)
+        Assert.Equal("Span 1 - Beam 2 - C80", hs.Range("Header2").Value)
+        Assert.Equal(101.9875, hs.Range("D10").Value, 6)
+
+        ' A lower haunch at the left bearing goes to Input_Span and leaves too little flange clearance
+        ' near midspan for the design criteria; the field criteria allow it.
+        hs.Range("Haunch_LftBrg").Value = 0.25
+        Assert.Equal(0.25, Sheet(host, "tabInput_Span").Range("R2").Value)
+        Assert.Equal(0.25, hs.Range("K10").Value, 6)
+        Assert.True(hs.Range("N15").Value < 0)
+        Assert.Equal(flagged, hs.Range("N15").Interior.Color)
+        pane.cboClearanceCriteria.SelectedIndex = 1
+        Assert.Equal(-0.5, hs.Range("FlangeClear_BOS").Value)
+        Assert.NotEqual(flagged, hs.Range("N15").Interior.Color)
+
+        pane.cboNumDecimals.SelectedIndex = 0
+        Assert.Equal("0.0", hs.Range("K12").NumberFormat)
+    End Sub
+
+    <Fact>
+    Public Sub VertProfileRebuildsTheTableForTheNumberOfVPIsAndChecksEdits()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Open(host)
+        Dim vp = Sheet(host, "tabVertProfile")
+        vp.Range("NumVPIs").Value = 4
+        Assert.Equal(New Object() {1.0, 2.0, 3.0, 4.0}, CType(vp.Range("B5:B8").Value, Object(,)).Cast(Of Object).ToArray())
+        Assert.Equal(10500.0, vp.Range("C6").Value)
+        Assert.Null(vp.Range("C8").Value)
+        vp.Range("C8").Value = "x"
+        Assert.Equal(RGB(255, 199, 206), vp.Range("C8").Interior.Color)
+        vp.Range("C8").Value = 12500
+        vp.Range("D8").Value = 102
+        vp.Range("E7").Value = 2000
+        Assert.Equal(RGB(255, 242, 204), vp.Range("C8").Interior.Color)
+        ' The curve lengths of the first and last VPI are blanked.
+        Assert.Null(vp.Range("E8").Value)
+        Using driver As New FormDriver
+            Sheet(host, "tabHaunches").Activate()
+            Assert.Empty(driver.Messages)
+        End Using
+        Assert.True(Globals.ThisAddIn.tskHaunchElevs.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub ElevTablesBuildsTopOfSlabHaunchAndSeatTables()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Open(host)
+        Dim et = Sheet(host, "tabElevTables")
+        et.Activate()
+        Assert.Equal("Top of Slab Elevations - Span 1", et.Range("C2").Value)
+        Assert.Equal("Beam 1", et.Range("B6").Value)
+        Assert.Equal(101.8375, et.Range("C6").Value, 6)
+        Assert.Equal("Top of Slab Elevations - Span 2", et.Range("N2").Value)
+        ' Beam lines only, below: top of slab less the slab (8 in).
+        Assert.Equal("AnchorCell_BLH", et.Range("C15").Name.Name)
+        Assert.Equal("Beam 1", et.Range("B15").Value)
+        Assert.Equal(101.8375 - 8 / 12, et.Range("C15").Value, 6)
+        ' Seats: less haunch (1.25 in), slab, beam (3.75 ft) and bearing (2 in).
+        Assert.Equal("Beam Seat Elevations", et.Range("C20").Value)
+        Assert.Equal(101.8375 - 1.25 / 12 - 8 / 12 - 3.75 - 2 / 12, et.Range("C23").Value, 6)
+    End Sub
+
+    <Fact>
     Public Sub HaunchesDump()
         Dim host As ExcelHost.ExcelHost = Nothing
         Dim pane = Open(host)
