@@ -212,9 +212,13 @@ Public Class HaunchElevsTests
         Assert.Equal("C70", pane.lblBeamSize.Text)
         Choose(pane.cboBeamLine, 1)
         Assert.Equal("0.0200", pane.lblInput_CrossSlope.Text)
-        For r = 3 To 16
-            Console.WriteLine(String.Join(" | ", Enumerable.Range(1, 8).Select(Function(c) CStr(dc.Cells(r, c).Value))))
-        Next
+        Assert.Equal(New Object() {"Gutter Lt", "Beam 1", "Beam 2", "Beam 3", "Beam 4", "Gutter Rt"}, CType(dc.Range("C3:H3").Value, Object(,)).Cast(Of Object).ToArray())
+        Assert.Equal(-11.25, dc.Range("D4").Value)
+        Assert.Equal(11.0, dc.Range("B15").Value)
+        ' Span 2 starts at 100+81 with a 15 degree skew: Beam 1's first point is 11.25 tan 15 ft back.
+        Dim x = 10081 - 11.25 * Math.Tan(15 * Math.PI / 180) - 9500
+        Assert.Equal(100 + 0.005 * x - 0.007 * x * x / 4000 - 11.25 * 0.02, dc.Range("D5").Value, 6)
+        Assert.StartsWith("Note:", dc.Range("B16").Value)
     End Sub
 
     <Fact>
@@ -300,24 +304,87 @@ Public Class HaunchElevsTests
     End Sub
 
     <Fact>
-    Public Sub HaunchesDump()
+    Public Sub AddSectionCopiesTheCrossSectionSheetUnderTheNewID()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        ShowTab(host, pane, pane.tbpgCrossSections)
+        Dim wb = host.App.ActiveWorkbook, count = wb.Worksheets.Count
+        Using driver As New FormDriver
+            driver.Answer(Of Form)(Sub(f)
+                                      f.Controls.OfType(Of TextBox)().Single().Text = "Stage 2"
+                                      f.AcceptButton.PerformClick()
+                                  End Sub)
+            pane.btnAddSection.PerformClick()
+            Assert.Equal(0, driver.Pending)
+        End Using
+        Assert.Equal("Stage 2", pane.cboSectionID.Items(pane.cboSectionID.Items.Count - 1))
+        Assert.Equal(count + 1, wb.Worksheets.Count)
+        Dim copy As Excel.Worksheet = wb.Worksheets(1)
+        Assert.Equal("tabCrossSection_40ft_Sym_6Beams1", copy.CodeName)
+        Assert.Equal("Beam 6", copy.Range("D8").Value)
+        Assert.Equal("tabDeckCrossSection", CType(host.App.ActiveSheet, Excel.Worksheet).CodeName)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickOnThePaneShowsTheVersionInfo()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Dim pane = Open(host)
+        Using driver As New FormDriver
+            Dim major As String = Nothing
+            driver.Answer(Of frmVersionInfo)(Sub(f)
+                                                major = f.txtMajorVersion.Text
+                                                f.Close()
+                                            End Sub)
+            GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pane, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
+            Assert.Equal("3", major)
+        End Using
+    End Sub
+
+    ' ----- The rules the elevations rest on -----
+
+    <Fact>
+    Public Sub StationTextOfTheSpanBecomesFeetForTheBearings()
         Dim host As ExcelHost.ExcelHost = Nothing
         Dim pane = Open(host)
         Dim hs = Sheet(host, "tabHaunches")
         hs.Activate()
-        For r = 1 To 22
-            Console.WriteLine(String.Join(" | ", Enumerable.Range(2, 19).Select(Function(c) If(TypeOf hs.Cells(r, c).Value Is Runtime.InteropServices.ErrorWrapper, "ERR " & hs.Cells(r, c).Formula, CStr(hs.Cells(r, c).Value)))))
-        Next
+        Choose(pane.cboSpanNum_HaunchTab, 1)
+        ' "100+81.00" and a 70 ft beam.
+        Assert.Equal(10081.0, hs.Range("CLBrgSta_Left").Value)
+        Assert.Equal(10151.0, hs.Range("CLBrgSta_Right").Value)
     End Sub
 
     <Fact>
-    Public Sub ElevTablesDump()
+    Public Sub ProfileGradeFollowsTheVerticalCurveAndStraightGrades()
         Dim host As ExcelHost.ExcelHost = Nothing
         Dim pane = Open(host)
-        Dim et = Sheet(host, "tabElevTables")
-        et.Activate()
-        For r = 1 To 30
-            Console.WriteLine(String.Join(" | ", Enumerable.Range(2, 14).Select(Function(c) CStr(et.Cells(r, c).Value))))
-        Next
+        Dim dc = Sheet(host, "tabDeckCrossSection")
+        ' Beam 2 (offset -3.75, cross slope 0.02), span 1 from 100+00, points every 8 ft. The curve
+        ' runs from VPI 1 (95+00, 100.00) to VPI 3: grades +0.5% and -0.2%, L = 2000 ft.
+        Dim curve = Function(x As Double) 100 + 0.005 * x - 0.007 * x * x / (2 * 2000) - 3.75 * 0.02
+        Assert.Equal(curve(500), dc.Range("E5").Value, 9)
+        Assert.Equal(curve(540), dc.Range("E10").Value, 9)
+        ' With two VPIs the profile is one straight grade.
+        Sheet(host, "tabVertProfile").Range("NumVPIs").Value = 2
+        ShowTab(host, pane, pane.tbpgCrossSections)
+        Choose(pane.cboSpanNum, 0)
+        Assert.Equal(100 + 0.005 * 540 - 3.75 * 0.02, dc.Range("E10").Value, 9)
+    End Sub
+
+    <Fact>
+    Public Sub CamberIsParabolicAndDeflectionIsTheUniformLoadCurve()
+        Dim host As ExcelHost.ExcelHost = Nothing
+        Open(host)
+        Dim hs = Sheet(host, "tabHaunches")
+        hs.Activate()
+        ' C80: camber after losses 1.78 in; 0 at the bearings, 4C(x/L)(1 - x/L) between.
+        Assert.Equal(0.0, hs.Range("E10").Value, 9)
+        Assert.Equal(1.78 * 0.64, hs.Range("E12").Value, 9)
+        Assert.Equal(1.78, hs.Range("E15").Value, 9)
+        ' Slab load for type C: 0.757 x spacing 7.5 / max 9 x slab 8 / 8 (k/ft); at midspan 5wL^4/384EI
+        ' with L in inches, E = 1820 sqrt(f'c in ksi), I of type C.
+        Dim w = 0.757 * 7.5 / 9 / 12, L = 80 * 12, E = 1820 * Math.Sqrt(6), I = 125390
+        Assert.Equal(5 * w * L ^ 4 / (384 * E * I), hs.Range("E15").Value - hs.Range("F15").Value, 9)
+        Assert.Equal(0.0, hs.Range("F20").Value, 9)
     End Sub
 End Class
