@@ -276,6 +276,8 @@ Partial Public Class HaunchElevsTaskPane
             Dim WrkSht As Excel.Worksheet
             Dim FoundWrkSht As Excel.Worksheet
 
+            ' Made at start, with no workbook open, the object has no workbook to search.
+            If WrkBook Is Nothing Then Return Nothing
             Dim sName As String = WrkBook.Name
 
             Dim iCount As Integer = WrkBook.Worksheets.Count

@@ -100,6 +100,8 @@ Partial Public Class HaunchElevsTaskPane
     ''' routing. Edits on any other sheet are ignored.
     ''' </summary>
     Private Sub SheetChanged(ByVal Sheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal Target As Microsoft.Office.Interop.Excel.Range)
+        ' Until a HaunchElevs workbook has opened, Tab finds none of its sheets: nothing to do.
+        If Tab.Haunches Is Nothing Then Exit Sub
         If Sheet.CodeName = Tab.Haunches.CodeName Then
             SheetChanged_HaunchElevs(Sheet, Target)
         ElseIf Sheet.CodeName = Tab.VertProfile.CodeName Then

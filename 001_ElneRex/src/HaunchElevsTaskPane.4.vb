@@ -280,6 +280,8 @@ Partial Public Class HaunchElevsTaskPane
     ''' runs.
     ''' </summary>
     Private Sub SheetActivate(ByVal WrkSht As Object)
+        ' Until a HaunchElevs workbook has opened, Tab finds none of its sheets: nothing to do.
+        If Tab.Haunches Is Nothing Then Exit Sub
 
         Dim BridgeToolsRibbon As BridgeToolsRibbon = Globals.Ribbons.Ribbon1
         Dim Pane As Microsoft.Office.Tools.CustomTaskPane = GetTaskPane("HaunchElevsTaskPane")
