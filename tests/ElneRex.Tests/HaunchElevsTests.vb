@@ -256,6 +256,12 @@ Public Class HaunchElevsTests
         Assert.Equal(-0.5, hs.Range("FlangeClear_BOS").Value)
         Assert.NotEqual(flagged, hs.Range("N15").Interior.Color)
 
+        ' Bearing heights and stirrup extensions are inputs too.
+        hs.Range("BrgHgt_Left").Value = 3
+        Assert.Equal(3.0, Sheet(host, "tabInput_Span").Range("T2").Value)
+        hs.Range("M12").Value = 5
+        Assert.Equal(5.0, Sheet(host, "tabInput_Stirrups").Range("A5").Value)
+
         pane.cboNumDecimals.SelectedIndex = 0
         Assert.Equal("0.0", hs.Range("K12").NumberFormat)
     End Sub
