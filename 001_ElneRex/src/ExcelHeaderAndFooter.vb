@@ -265,8 +265,9 @@ Public Class ExcelHeaderAndFooter
 
     ''' <summary>
     ''' Writes the dialog's values straight into the stored HeaderInfo, so the blanking below also
-    ''' changes the saved settings. Because properties are set one by one, InputChanged is not
-    ''' raised. The user then picks sheets, and the result goes to DialogResult.
+    ''' changes the saved settings. The properties are set one by one, so the header is assigned
+    ''' back afterwards to raise InputChanged (the settings are saved). The user then picks sheets,
+    ''' and the result goes to DialogResult.
     ''' </summary>
     Public Shared Sub FindAndUpdate()
         'Populate the active worksheet list
@@ -304,6 +305,7 @@ Public Class ExcelHeaderAndFooter
             If .Checker = "" Then .DateChecked = ""
             If .Backchecker = "" Then .DateBackchecked = ""
         End With
+        Globals.ThisAddIn.ConfigSettings.ExcelMakerCheckerHeader = HeaderList
 
         Dim wBook As Excel.Workbook = Globals.ThisAddIn.Application.ActiveWorkbook
         Dim frm2 As New frmUpdateHeadersDialog

@@ -1,4 +1,5 @@
 Imports Excel = Microsoft.Office.Interop.Excel
+Imports System.Runtime.Serialization.Formatters.Binary
 
 Public Class ThisAddIn
 
@@ -12,9 +13,19 @@ Public Class ThisAddIn
     Private mInteriorStrip As InteriorStrip
     Friend tskStakingCoords As Microsoft.Office.Tools.CustomTaskPane
     Friend tskHaunchElevs As Microsoft.Office.Tools.CustomTaskPane
+    Private mConfigSettings As ConfigSettings
+    Private ReadOnly mConfigFile As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "ElneRex", "ConfigSettings.bin")
+
+    ''' <summary>The user's settings (the header last entered), kept in the application-data folder.</summary>
+    Friend ReadOnly Property ConfigSettings As ConfigSettings
+        Get
+            Return mConfigSettings
+        End Get
+    End Property
 
     Private Sub ThisAddIn_Startup() Handles Me.Startup
         ProgramDeclarations.XL = Application
+        LoadConfigSettings()
 
         Dim DesignApps As New EVTAZO_DesignApps
         Dim MasterworksJob As New Masterworks
@@ -22,6 +33,8 @@ Public Class ThisAddIn
         Dim CCSQuantities As New CCSBarQuantities
         Dim PileBents As New PileBentReactions
         Dim DevLth As New DevelopmentLthCalculator
+        Dim HeaderAndFooter As New ExcelHeaderAndFooter
+        Globals.Ribbons.Ribbon1.grpXLHeader.Visible = True 'Headers apply to any workbook
 
         AddHandler Application.WorkbookOpen, AddressOf Application_WorkbookOpen
         AddHandler Application.WorkbookActivate, Sub(Wb) RaiseEvent WorkbookActivate(Wb)
@@ -43,6 +56,29 @@ Public Class ThisAddIn
             mInteriorStrip = New InteriorStrip
         End If
         RaiseEvent WorkbookOpen(Wb)
+    End Sub
+
+    ''' <summary>
+    ''' Reads the saved settings, or starts new ones when there is no file yet, and saves them each
+    ''' time they raise InputChanged.
+    ''' </summary>
+    Private Sub LoadConfigSettings()
+        mConfigSettings = New ConfigSettings
+        If IO.File.Exists(mConfigFile) Then
+            Using Stream As New IO.FileStream(mConfigFile, IO.FileMode.Open, IO.FileAccess.Read)
+                Dim Formatter As New BinaryFormatter With {.Binder = New InputFileDeserializationClass}
+                mConfigSettings = DirectCast(Formatter.Deserialize(Stream), ConfigSettings)
+            End Using
+        End If
+        AddHandler mConfigSettings.InputChanged, AddressOf SaveConfigSettings
+    End Sub
+
+    Private Sub SaveConfigSettings()
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(mConfigFile))
+        Using Stream As New IO.FileStream(mConfigFile, IO.FileMode.Create)
+            Dim Formatter As New BinaryFormatter
+            Formatter.Serialize(Stream, mConfigSettings)
+        End Using
     End Sub
 
     Private Sub ThisAddIn_Shutdown() Handles Me.Shutdown

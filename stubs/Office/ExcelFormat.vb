@@ -1,6 +1,6 @@
 ' Stand-in for the formatting objects of Excel's Range and Worksheet (Font, Interior, Borders,
-' PageSetup, CustomProperties). Colours and styles go into the ClosedXML cells, so they are saved;
-' page setup and header pictures are kept here (ClosedXML does not write header pictures).
+' PageSetup, CustomProperties). Colours, styles, headers, footers and margins go into the ClosedXML
+' workbook, so they are saved; header pictures are kept here by file name (ClosedXML does not write them).
 Imports ClosedXML.Excel
 
 Namespace Microsoft.Office.Interop.Excel
@@ -324,23 +324,129 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property ThemeColor As Object
     End Class
 
-    ''' <summary>A sheet's page setup: headers, footers, margins, print area, header pictures.</summary>
+    ''' <summary>A sheet's page setup. Headers and footers (text with Excel's codes), margins (in points)
+    ''' and header/footer scaling are the ClosedXML sheet's, so they reach the saved file; a header picture
+    ''' keeps only its file name here (ClosedXML does not write header pictures), and so does the print area.</summary>
     Public Class PageSetup
-        Public Property LeftHeader As String = ""
-        Public Property CenterHeader As String = ""
-        Public Property RightHeader As String = ""
-        Public Property LeftFooter As String = ""
-        Public Property CenterFooter As String = ""
-        Public Property RightFooter As String = ""
+        Private ReadOnly mSheet As Worksheet
+        Friend Sub New(sheet As Worksheet)
+            mSheet = sheet
+        End Sub
+        Private ReadOnly Property XL As IXLPageSetup
+            Get
+                Return mSheet.XL.PageSetup
+            End Get
+        End Property
+        Private Shared Sub SetText(item As IXLHFItem, text As String)
+            item.Clear(XLHFOccurrence.AllPages)
+            item.AddText(text, XLHFOccurrence.AllPages)
+        End Sub
+        Public Property LeftHeader As String
+            Get
+                Return XL.Header.Left.GetText(XLHFOccurrence.OddPages)
+            End Get
+            Set(value As String)
+                SetText(XL.Header.Left, value)
+            End Set
+        End Property
+        Public Property CenterHeader As String
+            Get
+                Return XL.Header.Center.GetText(XLHFOccurrence.OddPages)
+            End Get
+            Set(value As String)
+                SetText(XL.Header.Center, value)
+            End Set
+        End Property
+        Public Property RightHeader As String
+            Get
+                Return XL.Header.Right.GetText(XLHFOccurrence.OddPages)
+            End Get
+            Set(value As String)
+                SetText(XL.Header.Right, value)
+            End Set
+        End Property
+        Public Property LeftFooter As String
+            Get
+                Return XL.Footer.Left.GetText(XLHFOccurrence.OddPages)
+            End Get
+            Set(value As String)
+                SetText(XL.Footer.Left, value)
+            End Set
+        End Property
+        Public Property CenterFooter As String
+            Get
+                Return XL.Footer.Center.GetText(XLHFOccurrence.OddPages)
+            End Get
+            Set(value As String)
+                SetText(XL.Footer.Center, value)
+            End Set
+        End Property
+        Public Property RightFooter As String
+            Get
+                Return XL.Footer.Right.GetText(XLHFOccurrence.OddPages)
+            End Get
+            Set(value As String)
+                SetText(XL.Footer.Right, value)
+            End Set
+        End Property
         Public ReadOnly Property LeftHeaderPicture As New Graphic
         Public ReadOnly Property RightHeaderPicture As New Graphic
-        Public Property LeftMargin As Double = 50.4
-        Public Property RightMargin As Double = 50.4
-        Public Property TopMargin As Double = 54
-        Public Property BottomMargin As Double = 54
-        Public Property HeaderMargin As Double = 21.6
-        Public Property FooterMargin As Double = 21.6
-        Public Property ScaleWithDocHeaderFooter As Boolean = True
+        Public Property LeftMargin As Double
+            Get
+                Return XL.Margins.Left * 72
+            End Get
+            Set(value As Double)
+                XL.Margins.Left = value / 72
+            End Set
+        End Property
+        Public Property RightMargin As Double
+            Get
+                Return XL.Margins.Right * 72
+            End Get
+            Set(value As Double)
+                XL.Margins.Right = value / 72
+            End Set
+        End Property
+        Public Property TopMargin As Double
+            Get
+                Return XL.Margins.Top * 72
+            End Get
+            Set(value As Double)
+                XL.Margins.Top = value / 72
+            End Set
+        End Property
+        Public Property BottomMargin As Double
+            Get
+                Return XL.Margins.Bottom * 72
+            End Get
+            Set(value As Double)
+                XL.Margins.Bottom = value / 72
+            End Set
+        End Property
+        Public Property HeaderMargin As Double
+            Get
+                Return XL.Margins.Header * 72
+            End Get
+            Set(value As Double)
+                XL.Margins.Header = value / 72
+            End Set
+        End Property
+        Public Property FooterMargin As Double
+            Get
+                Return XL.Margins.Footer * 72
+            End Get
+            Set(value As Double)
+                XL.Margins.Footer = value / 72
+            End Set
+        End Property
+        Public Property ScaleWithDocHeaderFooter As Boolean
+            Get
+                Return XL.ScaleHFWithDocument
+            End Get
+            Set(value As Boolean)
+                XL.ScaleHFWithDocument = value
+            End Set
+        End Property
         Public Property PrintArea As Object = ""
     End Class
 

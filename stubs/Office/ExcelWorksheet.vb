@@ -10,7 +10,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Parent As Workbook
         Public ReadOnly Property Shapes As Shapes
-        Public ReadOnly Property PageSetup As New PageSetup
+        Public ReadOnly Property PageSetup As New PageSetup(Me)
         Public ReadOnly Property CustomProperties As New CustomProperties
 
         Friend Sub New(wb As Workbook, ws As IXLWorksheet, codeName As String)
