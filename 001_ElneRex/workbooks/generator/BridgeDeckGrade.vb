@@ -10,7 +10,7 @@ Module BridgeDeckGrade
         input.Cell("A1").Value = "BRIDGE DECK GRADE ADJUSTMENT"
         input.Cell("A3").Value = "Station" : input.Cell("B3").Value = "Plan Elevation (ft)" : input.Cell("C3").Value = "Survey Elevation (ft)"
         For i = 0 To 4
-            input.Cell(4 + i, 1).Value = "12+" & (i * 25).ToString("00") & ".00"
+            input.Cell(4 + i, 1).Value = (12 + i \ 4) & "+" & (i * 25 Mod 100).ToString("00") & ".00"
             input.Cell(4 + i, 2).Value = 850.0 + 0.02 * i * 25
             input.Cell(4 + i, 3).Value = 850.0 + 0.02 * i * 25 - 0.01 * i
         Next
