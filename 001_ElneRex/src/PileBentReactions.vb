@@ -662,13 +662,13 @@ Public Class PileBentReactions
 
             With rng
                 ' Resetting to black first clears red left from an earlier run.
-                .Offset(i - 1, 0).Font.Color = Color.Black
-                .Offset(i - 1, 1).Font.Color = Color.Black
+                .Offset(i - 1, 0).Font.Color = ColorTranslator.ToOle(Color.Black)
+                .Offset(i - 1, 1).Font.Color = ColorTranslator.ToOle(Color.Black)
                 ' A spacing above 8 shows as 9 piles at 7.51 in red; both cap types use the same
                 ' limits.
                 If CellValue > MaxCellValue Then
-                    .Offset(i - 1, 0).Font.Color = Color.Red
-                    .Offset(i - 1, 1).Font.Color = Color.Red
+                    .Offset(i - 1, 0).Font.Color = ColorTranslator.ToOle(Color.Red)
+                    .Offset(i - 1, 1).Font.Color = ColorTranslator.ToOle(Color.Red)
                     .Offset(i - 1, 0).Value = NumPiles
                     .Offset(i - 1, 1).Value = 7.51
                 End If

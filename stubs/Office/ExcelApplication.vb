@@ -17,7 +17,13 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property DisplayAlerts As Boolean = True
         Public Property CutCopyMode As Object
         Public Property StatusBar As Object
-        Public ReadOnly Property ActiveWindow As New Window
+        ''' <summary>The active workbook's window (each workbook has its own, as in Excel).</summary>
+        Public ReadOnly Property ActiveWindow As Window
+            Get
+                Return If(ActiveWorkbook?.Window, mNoWindow)
+            End Get
+        End Property
+        Private ReadOnly mNoWindow As New Window(Nothing)
         ''' <summary>Network places the add-in names (address prefix) mapped to folders on this machine,
         ''' as a drive mapping would: set by the host from its settings.</summary>
         Public ReadOnly Property MappedPlaces As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
@@ -155,7 +161,20 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Window
-        Public Property DisplayGridlines As Boolean = True
+        Private ReadOnly mWb As Workbook
+        Friend Sub New(wb As Workbook)
+            mWb = wb
+        End Sub
+        ''' <summary>Gridlines of the sheet active in the window (kept by the sheet and saved with it, as in Excel).</summary>
+        Public Property DisplayGridlines As Boolean
+            Get
+                Return If(TryCast(mWb?.ActiveSheet, Worksheet)?.XL.ShowGridLines, True)
+            End Get
+            Set(value As Boolean)
+                Dim sh = TryCast(mWb?.ActiveSheet, Worksheet)
+                If sh IsNot Nothing Then sh.XL.ShowGridLines = value
+            End Set
+        End Property
         Public Property DisplayHeadings As Boolean = True
         Public Property Visible As Boolean = True
         Public Property Zoom As Object = 100

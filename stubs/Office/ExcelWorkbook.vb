@@ -82,6 +82,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Application As Application
         Public ReadOnly Property CustomDocumentProperties As Microsoft.Office.Core.DocumentProperties
         Public Property Saved As Boolean = True
+        Friend ReadOnly Window As New Window(Me)
 
         Friend Sub New(app As Application, xwb As XLWorkbook, fullName As String)
             Me.Application = app
