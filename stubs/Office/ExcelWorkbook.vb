@@ -162,7 +162,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Friend Sub SetActiveSheet(sh As Worksheet)
-            If mActiveSheet Is sh Then Return
+            ' A sheet of another workbook brings its workbook to the front, even where it is that one's active sheet.
+            If mActiveSheet Is sh Then Application.ActivateWorkbook(Me) : Return
             mActiveSheet = sh
             Application.ActivateWorkbook(Me)
             Application.OnSheetActivate(sh)
@@ -174,7 +175,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property ProtectStructure As Boolean
             Get
-                Return mPassword IsNot Nothing
+                Return mPassword IsNot Nothing OrElse XL.IsProtected
             End Get
         End Property
 
@@ -188,6 +189,14 @@ Namespace Microsoft.Office.Interop.Excel
                 Throw New System.Runtime.InteropServices.COMException("The password you supplied is not correct.")
             End If
             mPassword = Nothing
+            ' Protection saved in the file is checked by ClosedXML against its password hash.
+            If XL.IsProtected Then
+                Try
+                    XL.Unprotect(CStr(If(Password, "")))
+                Catch ex As Exception
+                    Throw New System.Runtime.InteropServices.COMException("The password you supplied is not correct.")
+                End Try
+            End If
         End Sub
 
         ''' <summary>Fails, as Excel does, where the workbook's structure is protected.</summary>
