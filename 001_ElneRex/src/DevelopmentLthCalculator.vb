@@ -50,10 +50,10 @@ Friend Class DevelopmentLthCalculator
       End If
       If .cboTopOrBot.Text = "Top" Then
         BarLoc = BarLocationEnum.Top
-        ActiveSheet.Range("BarLocal").Value = "Top"
+        ActiveSheet.Range("BarLocation").Value = "Top"
       Else
         BarLoc = BarLocationEnum.Bottom
-        ActiveSheet.Range("BarLocal").Value = "Bottom"
+        ActiveSheet.Range("BarLocation").Value = "Bottom"
       End If
       UpdateResults(ActiveSheet, Epoxy, BarLoc)
       Globals.ThisAddIn.Application.EnableEvents = True
@@ -64,6 +64,8 @@ Friend Class DevelopmentLthCalculator
   Private Sub SheetActivate(Sheet As Object)
     With Globals.Ribbons.Ribbon1
       Dim ActiveSheet = CType(Sheet, Microsoft.Office.Interop.Excel.Worksheet)
+      ' The group shows only while a development length sheet is active.
+      .grpDevelopmentLth.Visible = (ActiveSheet.CodeName = "tabDevLth")
     End With
   End Sub
 

@@ -131,7 +131,7 @@ Partial Public Class EdgeStrip
                             BarLth = "N.A."
                             Key = "Bot_ES_D"
                             LapKey = "Bot_LapB"
-                            LapLths.Add(LapKey, "N.A.")
+                            LapLths(LapKey) = "N.A."
 
 
                         End If
@@ -375,13 +375,13 @@ Partial Public Class EdgeStrip
                     End With
 
                     LapKey = "Bot_LapA"
-                    LapLths.Add(LapKey, LapLth_New)
+                    LapLths(LapKey) = LapLth_New
 
                 End If
 
                 ' Each of the four passes sets Key before this line. BarLths gets Bot_ES_D,
                 ' Bot_MS_D, Bot_ES_E and Bot_MS_E, in that order.
-                BarLths.Add(Key, BarLth)
+                BarLths(Key) = BarLth
 
             Next
         Next

@@ -135,7 +135,7 @@ Partial Public Class EdgeStrip
                             ' The 1.3 factor matches the Class "B" lap recorded for this row.
                             BarLth = BarLth * 1.3
                             LapKey = "Top_LapA"
-                            LapLths.Add(LapKey, BarLth)
+                            LapLths(LapKey) = BarLth
 
                             Key = "Top_MS_D"
                             ' This is the far end of a lap centred at midspan (xMu = MuLth / 2),
@@ -171,7 +171,7 @@ Partial Public Class EdgeStrip
                             ' readers of LapLths must allow for text.
                             BarLth = "N.A."
                             LapKey = "Top_LapB"
-                            LapLths.Add(LapKey, BarLth)
+                            LapLths(LapKey) = BarLth
                         ElseIf Span = 2 Then
                             BarProp = BarType2as(0)
                             BarProps = IntrinsicFunctions.GetBarProps(BarProp)
@@ -248,7 +248,7 @@ Partial Public Class EdgeStrip
 
                             ' At 80 this lap goes to the LapB_Top row under key Top_LapB. Above 80
                             ' the same step uses the LapA_Top row and Top_LapA.
-                            LapComments = GetLapLth(SlabThk, BarSpacing, BarProp2a, BarProp1, LthC, xCoords, Mu, LapClass, LapComments)
+                            LapComments = GetLapLth(SlabThk, BarSpacing, BarProp2a, BarProp1, LthC, xCoords, Mu, bw, LapComments)
 
                             LapKey = "Top_LapB"
 
@@ -256,7 +256,7 @@ Partial Public Class EdgeStrip
                             ' must be called first.
                             BarLth = LapComments.Value2(1, IntrinsicFunctions.LapLthEnum.LapLth)
 
-                            LapLths.Add(LapKey, BarLth)
+                            LapLths(LapKey) = BarLth
                         ElseIf Span = 2 Then
                             ' Passing 0 as the threshold finds where Mu reaches zero; TCOLths(0)
                             ' is written below as the lap location.
@@ -278,7 +278,7 @@ Partial Public Class EdgeStrip
                             BarLth = DevelopmentLth.DevLth(BarLthParams) / 12
                             BarLth = BarLth * 1.3
                             LapKey = "Top_LapA"
-                            LapLths.Add(LapKey, BarLth)
+                            LapLths(LapKey) = BarLth
 
                             Key = "Top_MS_D"
                             BarNumMS = (MuLth + BarLth) / 2
@@ -358,12 +358,12 @@ Partial Public Class EdgeStrip
                             BarLthC = DevelopmentLth.DevLth(BarLthParams) / 12
                             LthC = (MuLth - BarNumMS) + BarLthC
 
-                            LapColumn = GetLapLth(SlabThk, BarSpacing, BarProp2a, BarProp1, LthC, xCoords, Mu, LapClass, LapColumn)
+                            LapColumn = GetLapLth(SlabThk, BarSpacing, BarProp2a, BarProp1, LthC, xCoords, Mu, bw, LapColumn)
 
                             LapKey = "Top_LapA"
                             BarLth = LapColumn.Value2(1, IntrinsicFunctions.LapLthEnum.LapLth)
 
-                            LapLths.Add(LapKey, BarLth)
+                            LapLths(LapKey) = BarLth
                         ElseIf Span = 2 Then
                             TCOLths = IntrinsicFunctions.LocateTCOs(xCoords, Mu, 0) ' in g.i.s. check to see if 1st interval should be 10" or 20".
                             ' Above 80 the leg 1, span 2 entry is just the first zero-moment
@@ -410,12 +410,12 @@ Partial Public Class EdgeStrip
                             BarLthC = DevelopmentLth.DevLth(BarLthParams) / 12
                             LthC = (MuLth - BarNumMS) + BarLthC
 
-                            LapComments = GetLapLth(SlabThk, BarSpacing, BarProp2a, BarProp1, LthC, xCoords, Mu, LapClass, LapComments)
+                            LapComments = GetLapLth(SlabThk, BarSpacing, BarProp2a, BarProp1, LthC, xCoords, Mu, bw, LapComments)
 
                             LapKey = "Top_LapB"
                             BarLth = LapComments.Value2(1, IntrinsicFunctions.LapLthEnum.LapLth)
 
-                            LapLths.Add(LapKey, BarLth)
+                            LapLths(LapKey) = BarLth
                         ElseIf Span = 2 Then
                             BarProp = BarType2as(0)
                             BarProps = IntrinsicFunctions.GetBarProps(BarProp)
@@ -438,7 +438,7 @@ Partial Public Class EdgeStrip
 
                 ' Key and BarNumMS are assigned in every branch reached for 70, 80 and above 80,
                 ' giving one entry per leg and span.
-                BarLths.Add(Key, BarNumMS)
+                BarLths(Key) = BarNumMS
 
             Next
         Next

@@ -33,7 +33,7 @@ Partial Public Class EdgeStrip
         Dim BarNum As Object
         Dim Bars As Object
 
-        Dim Params As New DevLthParameters
+        Dim Params As New DevelopmentLth.DevLthParameters
 
         Dim Epoxy As Boolean
         Epoxy = If(Tab.EdgeStrip.Range("EpoxyBars", Type.Missing).Value = "Yes", True, False)

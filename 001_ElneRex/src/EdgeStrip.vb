@@ -7,6 +7,11 @@ Imports Microsoft.Office.Tools.Ribbon
 Partial Public Class EdgeStrip
     Private Const bw As Double = 1.5833
     Private Const WearSurface As Double = 0
+    ' Traffic barrier terms of wDW (PopulateEdgeStrip): a slab bridge has no girders, and the barrier
+    ' stands on the slab edge with no curb or width correction.
+    Private Const girderSpacing As Double = 0
+    Private Const CurbWidth As Double = 0
+    Private Const TBWidthCorrection As Double = 0
     'This code runs on the Slab_Strip worksheet ------------------------------------------------------------------------------------
     Dim frmLayouts As New frmBarLayouts
     Dim Tab As New WorkSheetCodeName

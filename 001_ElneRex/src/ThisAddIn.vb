@@ -10,6 +10,7 @@ Public Class ThisAddIn
     Public Event SheetBeforeRightClick(Sh As Object, Target As Excel.Range, Cancel As Boolean)
 
     Private mInteriorStrip As InteriorStrip
+    Private mEdgeStrip As EdgeStrip
     Friend tskStakingCoords As Microsoft.Office.Tools.CustomTaskPane
     Friend tskHaunchElevs As Microsoft.Office.Tools.CustomTaskPane
 
@@ -41,6 +42,9 @@ Public Class ThisAddIn
         Next
         If WorkbookID = "CCS_Interior" AndAlso mInteriorStrip Is Nothing Then
             mInteriorStrip = New InteriorStrip
+        End If
+        If WorkbookID = "CCS_Edge" AndAlso mEdgeStrip Is Nothing Then
+            mEdgeStrip = New EdgeStrip
         End If
         RaiseEvent WorkbookOpen(Wb)
     End Sub
