@@ -12,11 +12,11 @@ Partial Public Class EdgeStrip
         Dim ShapeIndex As Integer
         Dim ShName As String
         Dim ActiveTab As String
-        If Tab.Results.Shapes.Count = 1 Then Tab.Results.Shapes(0).Delete()
+        If Tab.Results.Shapes.Count = 1 Then Tab.Results.Shapes(1).Delete()
         ShapeIndex = Tab.Results.Shapes.Count
 
         While Tab.Results.Shapes.Count > 0
-            Tab.Results.Shapes(ShapeIndex - 1).Delete()
+            Tab.Results.Shapes(ShapeIndex).Delete()
             ShapeIndex = ShapeIndex - 1
         End While
 

@@ -67,7 +67,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>A cell block by address ("A1", "A1:C3"), by defined name, or between two cells.</summary>
         Public ReadOnly Property Range(Cell1 As Object, Optional Cell2 As Object = Nothing) As Range
             Get
-                If Cell2 IsNot Nothing Then
+                If Cell2 IsNot Nothing AndAlso Not TypeOf Cell2 Is System.Reflection.Missing Then
                     Dim a = If(TypeOf Cell1 Is Range, DirectCast(Cell1, Range), Range(Cell1))
                     Dim b = If(TypeOf Cell2 Is Range, DirectCast(Cell2, Range), Range(Cell2))
                     Return New Range(Me, Math.Min(a.Row, b.Row), Math.Min(a.Column, b.Column),
