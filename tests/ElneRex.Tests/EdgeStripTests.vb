@@ -28,6 +28,7 @@ Public Class EdgeStripTests
     <Fact>
     Public Sub OpeningShowsTheGroupAndDesignsThe70FtBridge()
         Assert.True(Ribbon.grpSlabStds_Edge.Visible)
+        Assert.Equal("Sample Engineering - Jane Doe", Book.CustomDocumentProperties("IssuedTo").Value)
         Assert.Equal("70", Ribbon.cboBridgeLths_Edge.Text)
         Assert.Equal("40", Ribbon.cboRdwyWidth_Edge.Text)
         Assert.Equal(14.5, Cell("tabEdgeStrip", "SlabDepth"))
