@@ -15,7 +15,8 @@ Module Program
         {"BarQuantitiesTable", AddressOf MakeBarQuantitiesTable},
         {"CCSBarQuantities", AddressOf MakeCCSBarQuantities},
         {"Masterworks", AddressOf MakeMasterworks},
-        {"PileBents", AddressOf MakePileBents}
+        {"PileBents", AddressOf MakePileBents},
+        {"CCS_Edge", AddressOf MakeEdgeStrip}
     }
 
     Function Main(args As String()) As Integer
