@@ -14,6 +14,9 @@ Module Program
     ReadOnly Kinds As New Dictionary(Of String, Func(Of String, String))(StringComparer.OrdinalIgnoreCase) From {
         {"BarQuantitiesTable", AddressOf MakeBarQuantitiesTable},
         {"CCSBarQuantities", AddressOf MakeCCSBarQuantities},
+        {"Masterworks", AddressOf MakeMasterworks},
+        {"PileBents", AddressOf MakePileBents},
+        {"CCS_Edge", AddressOf MakeEdgeStrip},
         {"BridgeDeckGrade", AddressOf MakeBridgeDeckGrade}
     }
 
