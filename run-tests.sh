@@ -6,8 +6,10 @@ dotnet build ElneRex.slnx -nologo -v quiet
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 log=$(mktemp)
 set +e
-MONO_IOMAP=all xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" \
-  tests/ElneRex.Tests/bin/Debug/net48/ElneRex.Tests.dll -noshadow "$@" 2>&1 | tee "$log"
+# A window manager gives the focused form the keyboard, as on a desktop (Form.ActiveForm needs it).
+MONO_IOMAP=all xvfb-run -a bash -c 'matchbox-window-manager -use_titlebar no & sleep 1
+  mono "$0/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" tests/ElneRex.Tests/bin/Debug/net48/ElneRex.Tests.dll -noshadow "${@:1}"' \
+  "$packages" "$@" 2>&1 | tee "$log"
 status=${PIPESTATUS[0]}
 set -e
 totals=$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' "$log" | tail -1)

@@ -17,6 +17,7 @@ Public Class HostWindow
     Private ReadOnly mPanes As New Panel With {.Dock = DockStyle.Right, .Width = 0}
     Private ReadOnly mTimer As New Timer With {.Interval = 250}
     Private ReadOnly mControls As New List(Of KeyValuePair(Of RibbonControl, Control))
+    Private ReadOnly mCombos As New Dictionary(Of RibbonComboBox, ComboBox)
     Private mDirty As Boolean = True
     Private mSheetNames As String = ""
     Private mPaneKey As String = ""
@@ -138,6 +139,7 @@ Public Class HostWindow
                 ctl = New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.LeftToRight, .Margin = New Padding(0)}
                 ctl.Controls.Add(New Label With {.Text = cbo.Label, .AutoSize = True, .Margin = New Padding(3, 6, 0, 0)})
                 ctl.Controls.Add(combo)
+                mCombos(cbo) = combo
             ElseIf TypeOf item Is RibbonMenu Then
                 Dim m = DirectCast(item, RibbonMenu)
                 Dim b As New Button With {.Text = m.Label & " ▾", .AutoSize = True}
@@ -176,11 +178,9 @@ Public Class HostWindow
         For Each pair In mControls
             pair.Value.Visible = pair.Key.Visible
             pair.Value.Enabled = pair.Key.Enabled
-            Dim cbo = TryCast(pair.Key, RibbonComboBox)
-            If cbo IsNot Nothing Then
-                Dim combo = pair.Value.Controls.OfType(Of ComboBox)().First()
-                If Not combo.Focused AndAlso combo.Text <> cbo.Text Then combo.Text = cbo.Text
-            End If
+        Next
+        For Each pair In mCombos
+            If Not pair.Value.Focused AndAlso pair.Value.Text <> pair.Key.Text Then pair.Value.Text = pair.Key.Text
         Next
     End Sub
 

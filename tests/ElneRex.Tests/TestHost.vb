@@ -35,7 +35,7 @@ End Module
 Friend NotInheritable Class FormDriver
     Implements IDisposable
     Private ReadOnly mTimer As New Timer With {.Interval = 50}
-    Private ReadOnly mAnswers As New Queue(Of Func(Of Form, Boolean))
+    Private ReadOnly mAnswers As New Queue(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Public ReadOnly Property Messages As New List(Of String)
 
     Public Sub New()
@@ -43,23 +43,19 @@ Friend NotInheritable Class FormDriver
         mTimer.Start()
     End Sub
 
-    ''' <summary>The next form of type T gets this answer (the action closes it, e.g. by a button's PerformClick).</summary>
+    ''' <summary>The next form of type T gets this answer (the action closes it, e.g. by a button's PerformClick).
+    ''' It runs from the form's own message loop, so a dialog it opens gets answered in turn.</summary>
     Public Sub Answer(Of T As Form)(act As Action(Of T))
-        mAnswers.Enqueue(Function(f)
-                             If Not TypeOf f Is T Then Return False
-                             act(DirectCast(f, T))
-                             Return True
-                         End Function)
+        mAnswers.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) TypeOf f Is T, Sub(f) act(DirectCast(f, T))))
     End Sub
 
     ''' <summary>The next message box is answered with the button of this text ("Yes", "No", "OK", "Cancel").</summary>
     Public Sub AnswerMessage(buttonText As String)
-        mAnswers.Enqueue(Function(f)
-                             If Not IsMessageBox(f) Then Return False
-                             Messages.Add(MessageText(f))
-                             Press(f, buttonText)
-                             Return True
-                         End Function)
+        mAnswers.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(AddressOf IsMessageBox,
+                                                                                  Sub(f)
+                                                                                      Messages.Add(MessageText(f))
+                                                                                      Press(f, buttonText)
+                                                                                  End Sub))
     End Sub
 
     Private Shared Function IsMessageBox(f As Form) As Boolean
@@ -79,8 +75,9 @@ Friend NotInheritable Class FormDriver
     Private Sub Tick(sender As Object, e As EventArgs)
         For Each f In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
             If Not f.Visible Then Continue For
-            If mAnswers.Count > 0 AndAlso mAnswers.Peek()(f) Then
-                mAnswers.Dequeue()
+            If mAnswers.Count > 0 AndAlso mAnswers.Peek().Key(f) Then
+                Dim answer = mAnswers.Dequeue().Value
+                f.BeginInvoke(Sub() answer(f))
             ElseIf IsMessageBox(f) Then
                 Messages.Add(MessageText(f))
                 f.Close()
