@@ -162,23 +162,23 @@ Partial Public Class InteriorStrip
         Title_Bot &= RdwyWidth & " - "
         Title_Top &= RdwyWidth & " - "
         For i = 1 To Tab.CapacityEnvelopeCharts.Shapes.Count
-            If Tab.CapacityEnvelopeCharts.Shapes(i - 1).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
+            If Tab.CapacityEnvelopeCharts.Shapes(i).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
                 ' Charts are found only by their exact shape name. A renamed chart is skipped and
                 ' keeps its old title and axis.
-                If Tab.CapacityEnvelopeCharts.Shapes(i - 1).Name = "Capacity Plot - Bot ES" Then
-                    Tab.CapacityEnvelopeCharts.Shapes(i - 1).Chart.ChartTitle.Caption = Title_Bot & "End Span"
+                If Tab.CapacityEnvelopeCharts.Shapes(i).Name = "Capacity Plot - Bot ES" Then
+                    Tab.CapacityEnvelopeCharts.Shapes(i).Chart.ChartTitle.Caption = Title_Bot & "End Span"
                     ' Ends the horizontal axis at the span length so the envelope fills the plot
                     ' without trailing space.
-                    Tab.CapacityEnvelopeCharts.Shapes(i - 1).Chart.Axes(Excel.XlAxisType.xlCategory).MaximumScale = Max_ES
-                ElseIf Tab.CapacityEnvelopeCharts.Shapes(i - 1).Name = "Capacity Plot - Bot MS" Then
-                    Tab.CapacityEnvelopeCharts.Shapes(i - 1).Chart.ChartTitle.Caption = Title_Bot & "Main Span"
-                    Tab.CapacityEnvelopeCharts.Shapes(i - 1).Chart.Axes(Excel.XlAxisType.xlCategory).MaximumScale = Max_MS
-                ElseIf Tab.CapacityEnvelopeCharts.Shapes(i - 1).Name = "Capacity Plot - Top ES" Then
-                    Tab.CapacityEnvelopeCharts.Shapes(i - 1).Chart.ChartTitle.Caption = Title_Top & "End Span"
-                    Tab.CapacityEnvelopeCharts.Shapes(i - 1).Chart.Axes(Excel.XlAxisType.xlCategory).MaximumScale = Max_ES
-                ElseIf Tab.CapacityEnvelopeCharts.Shapes(i - 1).Name = "Capacity Plot - Top MS" Then
-                    Tab.CapacityEnvelopeCharts.Shapes(i - 1).Chart.ChartTitle.Caption = Title_Top & "Main Span"
-                    Tab.CapacityEnvelopeCharts.Shapes(i - 1).Chart.Axes(Excel.XlAxisType.xlCategory).MaximumScale = Max_MS
+                    Tab.CapacityEnvelopeCharts.Shapes(i).Chart.Axes(Excel.XlAxisType.xlCategory).MaximumScale = Max_ES
+                ElseIf Tab.CapacityEnvelopeCharts.Shapes(i).Name = "Capacity Plot - Bot MS" Then
+                    Tab.CapacityEnvelopeCharts.Shapes(i).Chart.ChartTitle.Caption = Title_Bot & "Main Span"
+                    Tab.CapacityEnvelopeCharts.Shapes(i).Chart.Axes(Excel.XlAxisType.xlCategory).MaximumScale = Max_MS
+                ElseIf Tab.CapacityEnvelopeCharts.Shapes(i).Name = "Capacity Plot - Top ES" Then
+                    Tab.CapacityEnvelopeCharts.Shapes(i).Chart.ChartTitle.Caption = Title_Top & "End Span"
+                    Tab.CapacityEnvelopeCharts.Shapes(i).Chart.Axes(Excel.XlAxisType.xlCategory).MaximumScale = Max_ES
+                ElseIf Tab.CapacityEnvelopeCharts.Shapes(i).Name = "Capacity Plot - Top MS" Then
+                    Tab.CapacityEnvelopeCharts.Shapes(i).Chart.ChartTitle.Caption = Title_Top & "Main Span"
+                    Tab.CapacityEnvelopeCharts.Shapes(i).Chart.Axes(Excel.XlAxisType.xlCategory).MaximumScale = Max_MS
                 End If
             End If
         Next

@@ -400,7 +400,7 @@ Partial Public Class InteriorStrip
 
         ' The sheet is cleared only when it holds exactly one shape. That way a rerun replaces the
         ' earlier drawing instead of stacking a second one.
-        If Tab.Results.Shapes.Count = 1 Then Tab.Results.Shapes(0).Delete()
+        If Tab.Results.Shapes.Count = 1 Then Tab.Results.Shapes(1).Delete()
 
         ' Only lengths of 70–110 and 120–150 pick a drawing. Any other value leaves ShapeName
         ' unset for the lookup below.
@@ -423,7 +423,7 @@ Partial Public Class InteriorStrip
         Layout.Select()
         Tab.Results.Paste(Layout)
 
-        Shape = Tab.Results.Shapes(0)
+        Shape = Tab.Results.Shapes(1)
         ' These are fixed point offsets that place the drawing on the sheet.
         Shape.Top = 230
         Shape.Left = 20

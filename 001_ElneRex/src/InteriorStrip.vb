@@ -210,10 +210,10 @@ Partial Public Class InteriorStrip
                     If IsNumeric(Bar.Value) Then
                         If Bar.Value < 4 Or Bar.Value > 11 Then
                             blnBarSizeError = False
-                            Bar.Font.Color = Color.Red
-                            Bar.Interior.Color = Color.Yellow
+                            Bar.Font.Color = ColorTranslator.ToOle(Color.Red)
+                            Bar.Interior.Color = ColorTranslator.ToOle(Color.Yellow)
                         Else
-                            Bar.Font.Color = Color.Black
+                            Bar.Font.Color = ColorTranslator.ToOle(Color.Black)
                             Bar.Interior.ThemeColor = XlThemeColor.xlThemeColorAccent2
                             Bar.Interior.TintAndShade = 0.6
                             Bar.Interior.ThemeColor = XlThemeColor.xlThemeColorAccent2
@@ -223,8 +223,8 @@ Partial Public Class InteriorStrip
                         End If
                     ElseIf Bar.Value = Nothing Then
                         blnBarSizeError = False
-                        Bar.Font.Color = Color.Red
-                        Bar.Interior.Color = Color.Yellow
+                        Bar.Font.Color = ColorTranslator.ToOle(Color.Red)
+                        Bar.Interior.Color = ColorTranslator.ToOle(Color.Yellow)
                     End If
                 Next
             End If

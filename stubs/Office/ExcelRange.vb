@@ -284,7 +284,9 @@ Namespace Microsoft.Office.Interop.Excel
                     cell.FormulaA1 = s.Substring(1)
                 ElseIf s = "" Then
                     cell.Clear(XLClearOptions.Contents)
-                ElseIf Double.TryParse(s, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, d) Then
+                ElseIf Double.TryParse(s, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, d) AndAlso
+                       (Not s.Contains(",") OrElse System.Text.RegularExpressions.Regex.IsMatch(s, "^\s*[-+]?\d{1,3}(,\d{3})+(\.\d*)?\s*$")) Then
+                    ' Thousands separators only in groups of three, as Excel reads "1,234" but keeps "7,6,6" as text.
                     cell.Value = d
                 Else
                     cell.Value = s

@@ -80,8 +80,8 @@ Module InteriorStripWorkbook
         Next
         For i = 0 To 32
             Dim r = 31 + i
-            ' Temperature moments (per ft): rising to the piers in the end spans, even in the main span.
-            Dim tu = If(i < 11, 0.6 * i / 10, If(i < 22, 0.6, 0.6 * (32 - i) / 10))
+            ' Temperature (TU) moments of the restrained slab (per ft), even along the bridge.
+            Dim tu = 0.8
             ws.Cell(r, 12).Value = tu
             ws.Cell(r, 13).Value = -tu
             ' Factored (per the limit state's load factors) strip moments.
