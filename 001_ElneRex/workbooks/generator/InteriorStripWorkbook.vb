@@ -9,15 +9,15 @@ Module InteriorStripWorkbook
     ''' <summary>Bar sizes per length: bottom end span A-C, bottom main span A-C, top at piers A-C,
     ''' top at abutments A-C, top main span (middle bar only).</summary>
     ReadOnly BarSizes As Object()() = {
-        New Object() {7, 6, 6, 7, 6, 6, 8, 7, 7, 6, 5, 5, "N.A.", 6, "N.A."},
-        New Object() {7, 7, 6, 7, 7, 6, 8, 7, 7, 6, 5, 5, "N.A.", 6, "N.A."},
-        New Object() {8, 7, 6, 8, 7, 6, 8, 8, 7, 6, 5, 5, "N.A.", 6, "N.A."},
-        New Object() {8, 7, 7, 8, 7, 7, 9, 8, 7, 6, 6, 5, "N.A.", 6, "N.A."},
-        New Object() {8, 8, 7, 8, 8, 7, 9, 8, 8, 6, 6, 5, "N.A.", 6, "N.A."},
-        New Object() {9, 8, 7, 9, 8, 7, 9, 9, 8, 6, "N.A.", 5, "N.A.", 7, "N.A."},
-        New Object() {9, 8, 8, 9, 8, 8, 10, 9, 8, 7, "N.A.", 5, "N.A.", 7, "N.A."},
-        New Object() {9, 9, 8, 9, 9, 8, 10, 9, 9, 7, "N.A.", 6, "N.A.", 7, "N.A."},
-        New Object() {10, 9, 8, 10, 9, 8, 10, 10, 9, 7, "N.A.", 6, "N.A.", 8, "N.A."}}
+        New Object() {7, 6, 6, 8, 6, 6, 8, 7, 7, 6, 5, 5, "N.A.", 6, "N.A."},
+        New Object() {7, 7, 6, 8, 7, 6, 9, 7, 7, 6, 5, 5, "N.A.", 6, "N.A."},
+        New Object() {9, 7, 6, 9, 7, 6, 9, 8, 7, 6, 5, 5, "N.A.", 6, "N.A."},
+        New Object() {9, 7, 7, 9, 7, 7, 10, 8, 7, 6, 6, 5, "N.A.", 6, "N.A."},
+        New Object() {9, 8, 7, 9, 8, 7, 10, 9, 8, 6, 6, 5, "N.A.", 6, "N.A."},
+        New Object() {9, 8, 7, 10, 8, 7, 10, 9, 8, 6, "N.A.", 5, "N.A.", 7, "N.A."},
+        New Object() {9, 8, 8, 10, 8, 8, 11, 9, 8, 7, "N.A.", 5, "N.A.", 7, "N.A."},
+        New Object() {9, 9, 8, 10, 9, 8, 11, 10, 9, 7, "N.A.", 6, "N.A.", 7, "N.A."},
+        New Object() {10, 9, 8, 11, 9, 8, 11, 10, 10, 7, "N.A.", 6, "N.A.", 8, "N.A."}}
 
     Function MakeInteriorStrip(folder As String) As String
         Dim wb = NewWorkbook("CCS_Interior", 2)
