@@ -116,8 +116,9 @@ Public Class InteriorStripTests
 
     <Fact>
     Public Sub ActivatingTheSummaryFillsTheTableFor70To150Ft()
-        Sheet("tabSummary").Activate()
         Dim table = Sheet("tabSummary").Range("SummaryTable")
+        Assert.Null(table.Item(3, 1).Value)
+        Sheet("tabSummary").Activate()
         Dim spans = {21.0, 24.5, 27.5, 30.5, 33.5, 36.5, 39.5, 42.5, 45.5}
         For k = 1 To 9
             ' Row 3: end span bar C runs the whole end span; rows 14-18 laps and extensions.

@@ -202,6 +202,8 @@ Module InteriorStripWorkbook
         ws.AddPicture(IO.Path.Combine(art, "BarLayouts_Interior_70_110.png")).MoveTo(ws.Cell("B2")).Name = "Layout 70 to 110"
         ws.AddPicture(IO.Path.Combine(art, "BarLayouts_Interior_120_150.png")).MoveTo(ws.Cell("B30")).Name = "Layout 120 to 150"
 
+        ' The design parameters sheet opens in front.
+        wb.Worksheet("Interior Strip").Position = 1
         Dim path = IO.Path.Combine(folder, "CCS_Interior.xlsx")
         Finish(wb, path, codes, New Dictionary(Of String, String()) From {
             {"Moment Envelopes", {"Moment Envelopes - STR I - End Span", "Moment Envelopes - STR I - Main Span",
