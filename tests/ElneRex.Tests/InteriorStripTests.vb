@@ -23,6 +23,7 @@ Public Class InteriorStripTests
     <Fact>
     Public Sub OpeningShowsTheGroupAndRunsTheWholeDesignFor70Ft()
         Assert.True(mRibbon.grpSlabStds_Interior.Visible)
+        Assert.False(mRibbon.btnPrintSlabStdSheets_Interior.Visible)
         Assert.Equal("70", mRibbon.cboBridgeLths_Interior.Text)
         Assert.Equal("30", mRibbon.cboRdwyWidth_Interior.Text)
         Assert.Equal(70.0, Cell("tabInteriorStrip", "BridgeLth"))
@@ -151,6 +152,19 @@ Public Class InteriorStripTests
         Dim a = ast * 60 / (0.85 * 4 * 18)
         Assert.Equal(ast, CDbl(Cell("tabIntrmdResults", "Capacities_BotBars", 3, 3)), 6)
         Assert.Equal(0.9 * ast * 60 * (d - a / 2) / 12, CDbl(Cell("tabIntrmdResults", "Capacities_BotBars", 3, 5)), 6)
+    End Sub
+
+    <Fact>
+    Public Sub MaximumSpacingIsTheCrackControlLimitForTheServiceStress()
+        ' s = 525 / (beta_s fs) - 2 dc with beta_s = 1 + dc / (0.7 (h - dc)), for each row of both tables.
+        For Each name In {"MaxSpacing_BotBars", "MaxSpacing_TopBars"}
+            Dim t = Sheet("tabIntrmdResults").Range(name)
+            For r = 1 To 2
+                Dim dc = CDbl(t.Item(r, 4).Value), d = CDbl(t.Item(r, 5).Value), fs = CDbl(t.Item(r, 9).Value)
+                Assert.Equal(1 + dc / (0.7 * d), CDbl(t.Item(r, 10).Value), 6)
+                Assert.Equal(525 / ((1 + dc / (0.7 * d)) * fs) - 2 * dc, CDbl(t.Item(r, 11).Value), 6)
+            Next
+        Next
     End Sub
 
     <Fact>
