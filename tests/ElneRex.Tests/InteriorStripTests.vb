@@ -4,9 +4,14 @@ Imports Excel = Microsoft.Office.Interop.Excel
 ''' <summary>Slab Standards - Interior Strip: the jobs on the shipped CCS_Interior workbook, and the rules
 ''' (capacities, cut-offs, laps) the results rest on.</summary>
 Public Class InteriorStripTests
+    Implements IDisposable
     Private ReadOnly mHost As ExcelHost.ExcelHost = TestHost.StartAddIn()
     Private ReadOnly mWb As Excel.Workbook = TestHost.OpenCopy(mHost, "CCS_Interior.xlsx")
     Private ReadOnly mRibbon As BridgeToolsRibbon = Globals.Ribbons.Ribbon1
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mHost.Stop()
+    End Sub
 
     Private Function Sheet(codeName As String) As Excel.Worksheet
         Return mWb.Worksheets.Cast(Of Excel.Worksheet)().Single(Function(s) s.CodeName = codeName)
