@@ -47,12 +47,7 @@ Module InteriorStripWorkbook
                    "Bot_MS_C:B20", "Top_Abut_A:B21", "Top_ES_A:B22", "Top_ES_B:B23", "Top_ES_C:B24", "Top_MS_A:B25",
                    "Top_MS_B:B26", "Top_MS_C:B27", "LapLthHeader:A29", "Lap_ES_B:B30", "Lap_ES_C:B31", "Lap_MS_B:B32",
                    "ExtLthHeader:A34", "Bot_ES_Ext:B35", "Bot_MS_Ext:B36"}
-        For Each r In res
-            Dim p = r.IndexOf(":"c)
-            Dim name = r.Substring(0, p), addr = r.Substring(p + 1)
-            If addr.StartsWith("B") Then ws.Cell(addr.Split(":"c)(0)).CellLeft().Value = name
-            AddName(ws, name, addr)
-        Next
+        NameCells(ws, res)
 
         ' Interior Strip: design parameters (column B) and the 33-point moment table (end, main, end span).
         ws = sheet("Interior Strip", "tabInteriorStrip")
@@ -173,12 +168,7 @@ Module InteriorStripWorkbook
                   "InflectPts_Min_ES_STR:B39:C39", "InflectPts_Min_MS_STR:B40:C40", "InflectPts_Max_ES_SRV:B41:C41",
                   "InflectPts_Max_MS_SRV:B42:C42", "InflectPts_Min_ES_SRV:B43:C43", "InflectPts_Min_MS_SRV:B44:C44",
                   "Header_CamberDiag:A46", "wDL:B47", "M_Pier:B48", "Mcr:B49", "Ig:B50", "AnchorCell_Camber:A52"}
-        For Each r In ir
-            Dim p = r.IndexOf(":"c)
-            Dim name = r.Substring(0, p), addr = r.Substring(p + 1)
-            If addr.StartsWith("B") Then ws.Cell(addr.Split(":"c)(0)).CellLeft().Value = name
-            AddName(ws, name, addr)
-        Next
+        NameCells(ws, ir)
         Dim camberHeads = {"Location", "x (ft)", "M DL", "Bars", "Ast", "Icr", "Cracked", "Ie", "Delta Inst", "Delta LT", "Camber"}
         For c = 0 To 10 : ws.Cell(52, 1 + c).Value = camberHeads(c) : Next
         ' Last run's camber rows (the add-in clears the old rows below the anchor before writing).
@@ -211,6 +201,16 @@ Module InteriorStripWorkbook
             {"Capacity Envelopes", {"Capacity Plot - Bot ES", "Capacity Plot - Bot MS", "Capacity Plot - Top ES", "Capacity Plot - Top MS"}}})
         Return path
     End Function
+
+    ''' <summary>Names each "name:address" block; a block in column B gets its name as a label at its left.</summary>
+    Sub NameCells(ws As IXLWorksheet, list As String())
+        For Each r In list
+            Dim p = r.IndexOf(":"c)
+            Dim name = r.Substring(0, p), addr = r.Substring(p + 1)
+            If addr.StartsWith("B") Then ws.Cell(addr.Split(":"c)(0)).CellLeft().Value = name
+            AddName(ws, name, addr)
+        Next
+    End Sub
 
     ''' <summary>Per length, 33 rows (11 points in each of the three spans, x from each span's start) of
     ''' x, unit dead-load moment, LL+IM max and min (HL-93 truck with IM 1.33 plus 0.64 klf lane) and
