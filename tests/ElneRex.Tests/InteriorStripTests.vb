@@ -137,14 +137,14 @@ Public Class InteriorStripTests
     <Fact>
     Public Sub BarLayoutsButtonShowsTheInteriorLayouts()
         mRibbon.btnBarLayouts_Interior.PerformClick()
-        Dim f = Application.OpenForms.OfType(Of frmBarLayouts)().Single()
+        Dim f = Application.OpenForms.OfType(Of frmBarLayouts)().Single(Function(x) x.Visible)
         Try
             Assert.True(f.Visible)
             Assert.True(f.pnlInterior_BarLths.Visible)
             Assert.False(f.pnlEdge_BarLths.Visible)
             Assert.NotNull(f.picBarLayouts.Image)
         Finally
-            f.Hide()
+            f.Dispose()
         End Try
     End Sub
 
