@@ -17,6 +17,7 @@ Module Program
         {"Masterworks", AddressOf MakeMasterworks},
         {"PileBents", AddressOf MakePileBents},
         {"CCS_Edge", AddressOf MakeEdgeStrip},
+        {"BridgeDeckGrade", AddressOf MakeBridgeDeckGrade},
         {"InteriorStrip", AddressOf MakeInteriorStrip}
     }
 
