@@ -17,7 +17,8 @@ Module Program
         {"Masterworks", AddressOf MakeMasterworks},
         {"PileBents", AddressOf MakePileBents},
         {"CCS_Edge", AddressOf MakeEdgeStrip},
-        {"BridgeDeckGrade", AddressOf MakeBridgeDeckGrade}
+        {"BridgeDeckGrade", AddressOf MakeBridgeDeckGrade},
+        {"InteriorStrip", AddressOf MakeInteriorStrip}
     }
 
     Function Main(args As String()) As Integer
