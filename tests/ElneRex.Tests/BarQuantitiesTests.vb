@@ -1,4 +1,3 @@
-Imports ClosedXML.Excel
 Imports ElneRex
 Imports Excel = Microsoft.Office.Interop.Excel
 
@@ -123,28 +122,6 @@ Public Class BarQuantitiesTests
         Return {ws.Cells(r, 4).Value, ws.Cells(r, 5 + skew \ 5).Value, ws.Cells(r, 6 + skew \ 5).Value, ws.Cells(r, 7 + skew \ 5).Value}
     End Function
 
-    ''' <summary>
-    ''' A minimal stand-in for a strip workbook (CCS_Interior or CCS_Edge) until those ship: tabSummary
-    ''' SummaryTable (rows x 9, every cell one dimension) and tabBarSizes BarSizes (9 x cols, one size).
-    ''' It is opened under another ID, so the strip jobs leave it alone, and then given its own.
-    ''' </summary>
-    Private Shared Function OpenStrip(host As ExcelHost.ExcelHost, id As String, rows As Integer, cols As Integer, dimText As String, size As Integer) As Excel.Workbook
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "ElneRexTests", Guid.NewGuid().ToString("N") & ".xlsx")
-        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
-        Using x As New XLWorkbook()
-            x.CustomProperties.Add("WorkbookID", "stand-in")
-            Dim s = x.AddWorksheet("tabSummary"), b = x.AddWorksheet("tabBarSizes")
-            s.Range(3, 3, 2 + rows, 11).Value = dimText
-            s.DefinedNames.Add("SummaryTable", s.Range(3, 3, 2 + rows, 11))
-            b.Range(3, 3, 11, 2 + cols).Value = size
-            b.DefinedNames.Add("BarSizes", b.Range(3, 3, 11, 2 + cols))
-            x.SaveAs(path)
-        End Using
-        Dim wb = host.App.Workbooks.Open(path)
-        wb.CustomDocumentProperties("WorkbookID").Value = id
-        Return wb
-    End Function
-
     <Fact>
     Public Sub UpdateQuantitiesMenuIsEnabledOnBridgeLengthSheetsOnly()
         Dim host As ExcelHost.ExcelHost = Nothing
@@ -161,32 +138,39 @@ Public Class BarQuantitiesTests
     Public Sub CurrentBridgeTakesDimensionsAndSizesFromTheOpenStripWorkbooks()
         Dim host As ExcelHost.ExcelHost = Nothing
         Dim wb = OpenQuantities(host)
-        OpenStrip(host, "CCS_Interior", 18, 15, "9.10 (9'-2)", 8)
-        OpenStrip(host, "CCS_Edge", 11, 10, "4.40 (4'-5)", 9)
+        ' The strip workbooks fill their summaries when the Summary sheet is shown.
+        For Each name In {"CCS_Interior.xlsx", "CCS_Edge.xlsx"}
+            Dim strip = TestHost.OpenCopy(host, name)
+            strip.Worksheets("Summary").Activate()
+        Next
         Dim ws As Excel.Worksheet = wb.Worksheets("Bridge Lth 90")
         ws.Activate()
         Globals.Ribbons.Ribbon1.btnCCStds_UpdateCurrentBridge.PerformClick()
 
-        ' a1 = Bot ES A (interior) up to the next inch + 3 in: 9.4167 ft; a8 = Bot ES E (edge) the same way.
-        Assert.Equal(New Object() {"6a1", 26.0, "9'-5""", 368.0}, Bar(ws, 6))
-        Assert.Equal(New Object() {"6a8", 27.0, "4'-8""", 190.0}, Bar(ws, 13))
-        ' b1 is L shaped: 9.4167 + 2.25.
-        Assert.Equal(New Object() {"5b1", 23.0, "11'-8""", 280.0}, Bar(ws, 16))
+        ' The 90' columns of the strip summaries are copied: interior Bot ES A "21.02 (21'-1)", edge Bot ES E
+        ' "22.41 (22'-5)" (the edge strip has no Bot ES D up to 110, so this bridge has no a10).
+        Dim dims = wb.Worksheets("Bar Dimensions")
+        Assert.Equal("21.02 (21'-1)", dims.Range("E5").Value)
+        Assert.Equal("22.41 (22'-5)", dims.Range("E24").Value)
+        ' a1 = Bot ES A up to the next inch + 3 in: 21.0833 + 0.25 = 21'-4"; 26 x 21.3333 x 1.502 = 833.1 -> 834.
+        Assert.Equal(New Object() {"6a1", 26.0, "21'-4""", 834.0}, Bar(ws, 6))
+        ' a8 = Bot ES E (edge) the same way: 22.4167 + 0.25 = 22'-8"; 27 x 22.6667 x 1.502 = 919.2 -> 920.
+        Assert.Equal(New Object() {"6a8", 27.0, "22'-8""", 920.0}, Bar(ws, 13))
+        ' b1 is L shaped: Top Abut. A "3.06 (3'-1)" -> 3.0833 + 0.25 + 2.25 = 5'-7"; 23 x 5.5833 x 1.043 -> 134.
+        Assert.Equal(New Object() {"5b1", 23.0, "5'-7""", 134.0}, Bar(ws, 15))
         ' Transverse bars keep their own legs per skew; a "-" count prints "-".
-        Assert.Equal(New Object() {"5c1", 83.0, "61'-1""", 5288.0}, Bar(ws, 28, 45))
-        Assert.Equal(New Object() {"5c2", "-", "-", "-"}, Bar(ws, 29, 45))
-        Assert.Equal("9.10 (9'-2)", wb.Worksheets("Bar Dimensions").Range("C5").Value)
-        Assert.Equal("4.40 (4'-5)", wb.Worksheets("Bar Dimensions").Range("K33").Value)
-        ' The copied sizes are on the sheet and give the a / b sizes of the next update.
-        Assert.Equal(8.0, wb.Worksheets("Bar Sizes").Range("C7").Value)
-        Assert.Equal(9.0, wb.Worksheets("Bar Sizes").Range("H7").Value)
+        Assert.Equal(New Object() {"5c1", 83.0, "61'-1""", 5288.0}, Bar(ws, 27, 45))
+        Assert.Equal(New Object() {"5c2", "-", "-", "-"}, Bar(ws, 28, 45))
+        ' The copied sizes (interior Bot ES A #9, edge top end span #5 at 90') give the a / b sizes of the next update.
+        Assert.Equal(9.0, wb.Worksheets("Bar Sizes").Range("C7").Value)
+        Assert.Equal(5.0, wb.Worksheets("Bar Sizes").Range("J19").Value)
 
         ' One group of pictures, one per bar, from the bar shape images in the temp folder.
         Dim pics = ws.Shapes.Item(1).GroupItems
         Assert.Equal(1, ws.Shapes.Count)
-        Assert.Equal(26, pics.Count)
-        Assert.EndsWith("BarBend_L_Shape.bmp", pics.Item(11).SourceFile)
-        Assert.EndsWith("BarBend_U_Shape.bmp", pics.Item(26).SourceFile)
+        Assert.Equal(25, pics.Count)
+        Assert.EndsWith("BarBend_L_Shape.bmp", pics.Item(10).SourceFile)
+        Assert.EndsWith("BarBend_U_Shape.bmp", pics.Item(25).SourceFile)
     End Sub
 
     <Fact>

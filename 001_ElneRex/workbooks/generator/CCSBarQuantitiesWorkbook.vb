@@ -59,7 +59,7 @@ Module CCSBarQuantitiesWorkbook
         AddName(ws, "SummaryTable_Interior", "C5:K22")
         AddName(ws, "SummaryTable_Edge", "C23:K33")
 
-        ' Bar sizes: the copied strip blocks (interior 9 x 15 from C30, edge 9 x 10 from C42) and the a / b
+        ' Bar sizes: the copied strip blocks (interior 9 x 15 from C30, edge 9 x 12 from C42) and the a / b
         ' bar tables reading them (a1..a5 and b1..b7 from the interior strip, the others from the edge).
         ws = wb.AddWorksheet("Bar Sizes")
         codeNames(ws.Name) = "tabBarSizes"
@@ -69,14 +69,14 @@ Module CCSBarQuantitiesWorkbook
             For c = 0 To 14
                 ws.Cell(30 + i, 3 + c).Value = If(i < 5, 6, 7) - If(c >= 6, 1, 0)
             Next
-            For c = 0 To 9
+            For c = 0 To 11
                 ws.Cell(42 + i, 3 + c).Value = If(i < 4, 6, 7)
             Next
             ws.Cell(30 + i, 2).Value = Lengths(i)
             ws.Cell(42 + i, 2).Value = Lengths(i)
         Next
         AddName(ws, "BarSizes_Interior", "C30:Q38")
-        AddName(ws, "BarSizes_Edge", "C42:L50")
+        AddName(ws, "BarSizes_Edge", "C42:N50")
         ' Column of the interior (I) or edge (E) block each mark's size comes from.
         Dim aCols = {"I1", "I4", "I3", "I2", "I5", "E1", "E2", "E1", "E2", "E1"}
         Dim bCols = {"I10", "I7", "I9", "I8", "I8", "I8", "I8", "E7", "E8", "E9", "E9", "E10"}
@@ -129,12 +129,14 @@ Module CCSBarQuantitiesWorkbook
         Return XLHelper.GetColumnLetterFromNumber(2 + c) & If(col(0) = "I"c, 30, 42) + i
     End Function
 
-    ''' <summary>The marks a bridge length has: b7 below 120, b10 from 80, b11 from 90.</summary>
+    ''' <summary>The marks a bridge length has: b7 below 120, b10 from 80, b11 from 90; a10 from 120 and b12 from 90,
+    ''' as the edge strip has no Bot ES D bar up to 110 and no Top ES E bar below 90 (its summary reads N.A.).</summary>
     Private Function HasMark(mark As String, L As Integer) As Boolean
         Select Case mark
             Case "b7" : Return L < 120
             Case "b10" : Return L >= 80
-            Case "b11" : Return L >= 90
+            Case "b11", "b12" : Return L >= 90
+            Case "a10" : Return L >= 120
             Case Else : Return True
         End Select
     End Function
@@ -166,9 +168,9 @@ Module CCSBarQuantitiesWorkbook
 
         ' Marks with a second 2.25 ft leg are L shaped; the others straight.
         Dim marks As New List(Of String)
-        For m = 1 To 10 : marks.Add("a" & m) : Next
-        For m = 1 To 12
-            If HasMark("b" & m, L) Then marks.Add("b" & m)
+        For m = 1 To 22
+            Dim mark = If(m <= 10, "a" & m, "b" & (m - 10))
+            If HasMark(mark, L) Then marks.Add(mark)
         Next
         Dim lShaped = {"b1", "b7", "b8", "b9", If(L < 120, "b4", "b6")}
         Dim r = 6
