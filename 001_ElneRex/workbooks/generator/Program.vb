@@ -14,7 +14,12 @@ Module Program
     ReadOnly Kinds As New Dictionary(Of String, Func(Of String, String))(StringComparer.OrdinalIgnoreCase) From {
         {"HaunchElevs", AddressOf MakeHaunchElevs},
         {"BarQuantitiesTable", AddressOf MakeBarQuantitiesTable},
-        {"CCSBarQuantities", AddressOf MakeCCSBarQuantities}
+        {"CCSBarQuantities", AddressOf MakeCCSBarQuantities},
+        {"Masterworks", AddressOf MakeMasterworks},
+        {"PileBents", AddressOf MakePileBents},
+        {"CCS_Edge", AddressOf MakeEdgeStrip},
+        {"BridgeDeckGrade", AddressOf MakeBridgeDeckGrade},
+        {"InteriorStrip", AddressOf MakeInteriorStrip}
     }
 
     Function Main(args As String()) As Integer
