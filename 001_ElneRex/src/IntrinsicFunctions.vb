@@ -788,3 +788,13 @@ Friend Class IntrinsicFunctions
 
     End Function
 End Class
+
+Namespace RangeExtensions
+    ''' <summary>The anchor.GetRange(rows, cols) form of IntrinsicFunctions.GetRange.</summary>
+    Public Module RangeGetRange
+        <System.Runtime.CompilerServices.Extension()>
+        Public Function GetRange(ByVal AnchorCell As Microsoft.Office.Interop.Excel.Range, ByVal NumRows As Integer, ByVal NumCols As Integer) As Microsoft.Office.Interop.Excel.Range
+            Return IntrinsicFunctions.GetRange(AnchorCell, NumRows, NumCols)
+        End Function
+    End Module
+End Namespace

@@ -110,9 +110,40 @@ Partial Public Class StakingCoordsTaskPane
         End If
     End Sub
     Private Sub SheetChanged(ByVal [Sheet] As Object, ByVal Target As Excel.Range)
+        ' An edit of the alignment or station table is kept for Undo; Redo starts over.
+        Dim EditHistory As EditHistoryParameters = GetEditHistoryParams(TagEditMenu([Sheet], Target))
+        If EditHistory.AnchorCell Is Nothing Then Exit Sub
+        EditHistory.UndoHistory.Add(EditHistory.AnchorCell.Resize(EditHistory.NumRows, EditHistory.NumCols).Value2)
+        EditHistory.RedoHistory.Clear()
+        mnuItem_Undo.Enabled = True
+        mnuItem_Redo.Enabled = False
     End Sub
     Private Sub SheetBeforeRightClick(ByVal WrkSht As Excel.Worksheet, ByVal Target As Excel.Range, ByVal Cancel As Boolean)
+        If Tab.Main Is Nothing OrElse WrkSht.CodeName <> Tab.Main.CodeName Then Exit Sub
+        ' Undo and Redo act on the table that was clicked, when it has something to undo or redo.
+        Dim EditHistory As EditHistoryParameters = GetEditHistoryParams(TagEditMenu(WrkSht, Target))
+        mnuItem_Undo.Enabled = EditHistory.AnchorCell IsNot Nothing AndAlso EditHistory.UndoHistory.Count > 1
+        mnuItem_Redo.Enabled = EditHistory.AnchorCell IsNot Nothing AndAlso EditHistory.RedoHistory.Count > 0
+        mnuStrip_UndoRedoEdit.Show(Cursor.Position)
     End Sub
+    ''' <summary>
+    ''' Tags the Undo and Redo items with the table of the Main sheet that Target lies in ("HorzAlign"
+    ''' or "StaOffsets"; Nothing outside both) and returns the Undo item.
+    ''' </summary>
+    Private Function TagEditMenu(ByVal Sh As Object, ByVal Target As Excel.Range) As ToolStripMenuItem
+        mnuItem_Undo.Tag = Nothing
+        If Tab.Main IsNot Nothing AndAlso Sh.CodeName = Tab.Main.CodeName Then
+            For Each TableTag As String In {"HorzAlign", "StaOffsets"}
+                mnuItem_Undo.Tag = TableTag
+                With GetEditHistoryParams(mnuItem_Undo)
+                    If XL.Intersect(Target, .AnchorCell.Resize(.NumRows, .NumCols)) IsNot Nothing Then Exit For
+                End With
+                mnuItem_Undo.Tag = Nothing
+            Next
+        End If
+        mnuItem_Redo.Tag = mnuItem_Undo.Tag
+        Return mnuItem_Undo
+    End Function
     Private Sub btnViewTaskPane_Click(sender As Object, e As Tools.Ribbon.RibbonControlEventArgs)
         Globals.ThisAddIn.tskStakingCoords.Visible = True
     End Sub

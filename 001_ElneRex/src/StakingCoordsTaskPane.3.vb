@@ -192,7 +192,7 @@ Partial Public Class StakingCoordsTaskPane
     End Sub
 
 
-    Private Sub btnPrintOutput_Click(sender As Object, e As EventArgs)
+    Private Sub btnPrintOutput_Click(sender As Object, e As EventArgs) Handles btnPrintOutput.Click
         Dim numStations As Object = btnNumStas.Text
 
         If numStations = "" Then Exit Sub

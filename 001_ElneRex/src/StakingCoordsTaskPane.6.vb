@@ -201,8 +201,8 @@ Partial Public Class StakingCoordsTaskPane
         POBdist = CDbl(txtParallelAlignOffset.Text)
         If chkParallelAlign.Checked Then UseParallelCoords = True
 
-        ' Only the first row whose station falls on a curve or between two PIs is searched. The
-        ' flags and idx left by that row are reused for every row in the loop below.
+        ' The first row whose station falls on a curve or between two PIs shows that the stations
+        ' meet the alignment; each row's own curve or tangent is found again in the loop below.
         For i = 1 To NumRows
             Sta = CStr(StaRange(i, 1).value)
 
@@ -250,6 +250,11 @@ Partial Public Class StakingCoordsTaskPane
                 skew = SkewRange.Item(i, 1).value
                 Dim StationID As Object = IDRange.Item(i, 1).value
                 Dim OffsetPtID As Object = PtIDRange.Item(i, 1).value
+                PCTCurveFound = False
+                PISegmentFound = True
+                For idx = 2 To objAlignIntersectPoints.Count - 1
+                    If objAlignIntersectPoints(idx - 1).Radius > 0 AndAlso Sta >= objAlignIntersectPoints(idx - 1).PCsta AndAlso Sta <= objAlignIntersectPoints(idx - 1).PTsta Then PCTCurveFound = True : Exit For
+                Next idx
 
                 If Not UseParallelCoords Then
                     ' For the curve case, the offset point computed here is replaced by the curve

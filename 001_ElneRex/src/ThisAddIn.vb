@@ -22,6 +22,7 @@ Public Class ThisAddIn
         Dim CCSQuantities As New CCSBarQuantities
         Dim PileBents As New PileBentReactions
         Dim DevLth As New DevelopmentLthCalculator
+        tskStakingCoords = CustomTaskPanes.Add(New StakingCoordsTaskPane, "Staking Diagram Coordinates")
 
         AddHandler Application.WorkbookOpen, AddressOf Application_WorkbookOpen
         AddHandler Application.WorkbookActivate, Sub(Wb) RaiseEvent WorkbookActivate(Wb)

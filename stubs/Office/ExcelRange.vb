@@ -100,6 +100,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>Cells, or rows or columns for a Rows / Columns range.</summary>
         Public ReadOnly Property Count As Integer
             Get
+                If SpecialCellList IsNot Nothing Then Return SpecialCellList.Count
                 Select Case mKind
                     Case Kind.Rows : Return RowCount
                     Case Kind.Columns : Return ColumnCount
@@ -122,6 +123,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Cells As Range
             Get
+                If SpecialCellList IsNot Nothing Then Return Me
                 Return New Range(Worksheet, Row, Column, LastRow, LastColumn)
             End Get
         End Property
