@@ -135,6 +135,11 @@ Partial Public Class StakingCoordsTaskPane
         Call GeometryUtilities.Calc_HorzAlignment(PI_Class, Bln_TangentLthProblem)
 
         If Bln_TangentLthProblem Then
+            ' The message names the first base line whose run between curves is negative.
+            i = 1
+            Do While PI_Class(i - 1).Run > -0.000005
+                i += 1
+            Loop
             With PI_Class
                 Calced_TanLength = Format((.Item(i).TanLth), "0.0000")
                 CurveNum = Format(i - 1, "##")

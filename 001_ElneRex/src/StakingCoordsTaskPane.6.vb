@@ -233,6 +233,11 @@ Partial Public Class StakingCoordsTaskPane
         Next i
 
         ErrorReport = New ErrorReportClass
+        If HorzAlignPtsInOrder Then
+            ErrorReport.HasError = True
+            ErrorReport.TangentLthViolation = True
+            Exit Function
+        End If
 
         ' When no row was found, the function result is never assigned, so the caller receives
         ' Nothing with ErrorReport flagged.
@@ -273,10 +278,9 @@ Partial Public Class StakingCoordsTaskPane
                         End With
                         StartPt.x = AlignPtX
                         StartPt.y = AlignPtY
-                        ' The offset curve shares the curve's centre, and its radius shrinks by
-                        ' the offset. For example, R = 500 with offset 20 gives 480, so positive
-                        ' offsets lie toward the centre.
-                        OffsetRadius = OffsetRadius - OffsetDist
+                        ' The offset curve shares the curve's centre and passes through the offset
+                        ' point found above, on whichever side of the curve the offset lies.
+                        OffsetRadius = Math.Sqrt((OffsetPtX - CrvCenter.x) ^ 2 + (OffsetPtY - CrvCenter.y) ^ 2)
                         Results = GeometryUtilities.CurveAndLineIntersectPts(StartPt, CrvCenter, OffsetRadius, OffsetDist, skew)
                         With Results
                             OffsetPtX = .P2.x
@@ -330,9 +334,10 @@ Partial Public Class StakingCoordsTaskPane
                             End With
                             StartPt.x = ParallelPtX
                             StartPt.y = ParallelPtY
-                            ' The radius is reduced by both the parallel offset and the point
-                            ' offset. For example, R = 500, POB 12 and offset 3 give 485.
-                            OffsetRadius = OffsetRadius - (POBdist + OffsetDist)
+                            ' The offset curve passes through the point at the parallel offset plus
+                            ' the point offset, on whichever side of the curve that lies.
+                            GeometryUtilities.LocateOffsetPtFromAlign(objAlignIntersectPoints, Sta, POBdist + OffsetDist, AlignPtX, AlignPtY, OffsetPtX, OffsetPtY, StaOnHorzAlign)
+                            OffsetRadius = Math.Sqrt((OffsetPtX - CrvCenter.x) ^ 2 + (OffsetPtY - CrvCenter.y) ^ 2)
                             Results = GeometryUtilities.CurveAndLineIntersectPts(StartPt, CrvCenter, OffsetRadius, OffsetDist, skew)
                             With Results
                                 OffsetPtX = .P2.x
@@ -340,9 +345,10 @@ Partial Public Class StakingCoordsTaskPane
                             End With
 
                         ElseIf PISegmentFound Then
-                            'Unit direction from the parallel pt to the alignment pt, rotated by the skew angle
-                            dX = AlignPtX - ParallelPtX
-                            dY = AlignPtY - ParallelPtY
+                            'Unit direction of positive offsets at the station, rotated by the skew angle
+                            GeometryUtilities.LocateOffsetPtFromAlign(objAlignIntersectPoints, Sta, 1, AlignPtX, AlignPtY, dX, dY, StaOnHorzAlign)
+                            dX = dX - AlignPtX
+                            dY = dY - AlignPtY
                             DirX = dX / Math.Sqrt(dX ^ 2 + dY ^ 2)
                             DirY = dY / Math.Sqrt(dX ^ 2 + dY ^ 2)
                             ' Atan plus the sign of DirX recovers the full direction, as in the

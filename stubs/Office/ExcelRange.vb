@@ -154,6 +154,11 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Private Function Cell(RowIndex As Object, ColumnIndex As Object) As Range
+            ' Columns("B") or Columns("A:R"): columns by letter.
+            If ColumnIndex Is Nothing AndAlso mKind = Kind.Columns AndAlso TypeOf RowIndex Is String AndAlso Not IsNumeric(RowIndex) Then
+                Dim letters = CStr(RowIndex).Split(":"c)
+                Return New Range(Worksheet, Row, Column + ColumnNumber(letters(0)) - 1, LastRow, Column + ColumnNumber(letters.Last()) - 1, Kind.Columns)
+            End If
             Dim i = CInt(RowIndex)
             If ColumnIndex Is Nothing Then
                 Select Case mKind

@@ -12,6 +12,7 @@ Imports C = DocumentFormat.OpenXml.Drawing.Charts
 Module Program
     ''' <summary>Kind name -> maker. Each maker returns the file name it wrote.</summary>
     ReadOnly Kinds As New Dictionary(Of String, Func(Of String, String))(StringComparer.OrdinalIgnoreCase) From {
+        {"StakingCoords", AddressOf MakeStakingCoords}
     }
 
     Function Main(args As String()) As Integer
