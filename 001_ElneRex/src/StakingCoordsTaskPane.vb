@@ -281,6 +281,7 @@ Partial Public Class StakingCoordsTaskPane
         ' entry controls on the task pane.
         '---------------------------------------------------------------------------------
         Dim sh As Excel.Worksheet
+        ' The sheets are looked up in the workbook just opened, which is now the active one.
         Tab = New WorksheetCodeName
         ' Without a UserInput sheet, the ribbon buttons stay enabled but the pane is neither
         ' filled nor shown.

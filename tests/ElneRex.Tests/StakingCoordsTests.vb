@@ -9,7 +9,6 @@ Imports Excel = Microsoft.Office.Interop.Excel
 ''' </summary>
 Public Class StakingCoordsTests
     Private Const Template As String = "Staking Diagram Coordinates/Staking Diagram Coordinates - Template.xlsx"
-    Private Const Tol As Double = 0.001
 
     Private Shared Function Open(ByRef pane As StakingCoordsTaskPane, ByRef main As Excel.Worksheet) As ExcelHost.ExcelHost
         Dim host = TestHost.StartAddIn()
@@ -87,7 +86,7 @@ Public Class StakingCoordsTests
         Assert.Equal(1500 - 480 * Math.Cos(phi), CDbl(o.Item(2, 7).Value), 3)
         Assert.Equal(1392.8932 + 480 * Math.Sin(phi), CDbl(o.Item(2, 8).Value), 3)
         ' 20+00 on the NE tangent, 15 ft left at a 30 degree skew: 17.3205 ft along the turned line, projecting back to 19+91.340.
-        Assert.Equal({-17.3205, 1281.325, 1902.539, 1991.34}, {CDbl(o.Item(3, 5).Value), CDbl(o.Item(3, 7).Value), CDbl(o.Item(3, 8).Value), CDbl(o.Item(3, 9).Value)}.Select(Function(v) Math.Round(v, 3)).ToArray(), New RoundedComparer)
+        Assert.Equal({-17.3205, 1281.3254, 1902.5386, 1991.3397}, {5, 7, 8, 9}.Select(Function(c) Math.Round(CDbl(o.Item(3, c).Value), 4)).ToArray())
         ' 24+00 on the left-turning curve (centre 1300, 2324.264): 10 ft right is 10 ft away from the centre.
         Assert.Equal(310, Math.Sqrt((CDbl(o.Item(4, 7).Value) - 1300) ^ 2 + (CDbl(o.Item(4, 8).Value) - 2324.2641) ^ 2), 3)
         Assert.Equal({1605.0, 2800.0}, {Math.Round(CDbl(o.Item(5, 7).Value), 3), CDbl(o.Item(5, 9).Value)})
@@ -265,14 +264,4 @@ Public Class StakingCoordsTests
         Assert.Equal(90, Math.Sqrt(r.P2.x ^ 2 + r.P2.y ^ 2), 9)
         Assert.True(r.P2.y < 0 AndAlso r.P2.x > 80)
     End Sub
-
-    Private Class RoundedComparer
-        Implements IEqualityComparer(Of Double)
-        Public Overloads Function Equals(x As Double, y As Double) As Boolean Implements IEqualityComparer(Of Double).Equals
-            Return Math.Abs(x - y) < Tol
-        End Function
-        Public Overloads Function GetHashCode(obj As Double) As Integer Implements IEqualityComparer(Of Double).GetHashCode
-            Return 0
-        End Function
-    End Class
 End Class
