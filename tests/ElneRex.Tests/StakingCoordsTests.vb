@@ -123,6 +123,10 @@ Public Class StakingCoordsTests
         Dim pi2 = Enumerable.Range(3, 15).Select(Function(c) Math.Round(CDbl(rep.Cells(5, c).Value), 3)).ToArray()
         Assert.Equal({1000, 1600, 1600, 45, 500, 207.107, 1000, 1392.893, 1392.893, 1146.447, 1746.447, 1785.592, 1500, 1392.893, 392.699}, pi2)
         Assert.Equal({"-", 3014.105}, {rep.Cells(7, 6).Value, Math.Round(CDbl(rep.Cells(7, 5).Value), 3)})
+        ' A tangent longer than its base line is reported, and no sheet is added.
+        main.Range("AnchorCell_HorzAlign").Item(3, 4).Value = 2000
+        Assert.Contains("exceeds the available Base Line Segment Length of 600.0000", Click(pane.btnAlignReport).Single())
+        Assert.Equal(4, main.Parent.Sheets.Count)
     End Sub
 
     <Fact>
