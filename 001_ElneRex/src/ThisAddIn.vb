@@ -36,6 +36,7 @@ Public Class ThisAddIn
         Dim DevLth As New DevelopmentLthCalculator
         Dim HeaderAndFooter As New ExcelHeaderAndFooter
         Globals.Ribbons.Ribbon1.grpXLHeader.Visible = True 'Headers apply to any workbook
+        tskStakingCoords = CustomTaskPanes.Add(New StakingCoordsTaskPane, "Staking Diagram Coordinates")
 
         AddHandler Application.WorkbookOpen, AddressOf Application_WorkbookOpen
         AddHandler Application.WorkbookActivate, Sub(Wb) RaiseEvent WorkbookActivate(Wb)

@@ -18,7 +18,8 @@ Module Program
         {"PileBents", AddressOf MakePileBents},
         {"CCS_Edge", AddressOf MakeEdgeStrip},
         {"BridgeDeckGrade", AddressOf MakeBridgeDeckGrade},
-        {"InteriorStrip", AddressOf MakeInteriorStrip}
+        {"InteriorStrip", AddressOf MakeInteriorStrip},
+        {"StakingCoords", AddressOf MakeStakingCoords}
     }
 
     Function Main(args As String()) As Integer
