@@ -7,7 +7,7 @@ packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //'
 log=$(mktemp)
 set +e
 # A window manager gives the focused form the keyboard, as on a desktop (Form.ActiveForm needs it).
-MONO_IOMAP=all xvfb-run -a bash -c 'matchbox-window-manager -use_titlebar no & sleep 1
+MONO_IOMAP=all timeout 1800 xvfb-run -a bash -c 'matchbox-window-manager -use_titlebar no & sleep 1
   mono "$0/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" tests/ElneRex.Tests/bin/Debug/net48/ElneRex.Tests.dll -noshadow "${@:1}"' \
   "$packages" "$@" 2>&1 | tee "$log"
 status=${PIPESTATUS[0]}

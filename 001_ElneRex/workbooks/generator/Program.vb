@@ -32,7 +32,7 @@ Module Program
     End Function
 
     ''' <summary>A new workbook with the custom properties the add-in recognises it by.</summary>
-    Function NewWorkbook(workbookID As String, Optional majorVersion As Integer = 1) As XLWorkbook
+    Function NewWorkbook(workbookID As String, Optional majorVersion As Integer = 2) As XLWorkbook
         Dim wb As New XLWorkbook()
         wb.CustomProperties.Add("Source", "EVTAZO_BridgeTools")
         wb.CustomProperties.Add("WorkbookID", workbookID)
