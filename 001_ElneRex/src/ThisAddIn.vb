@@ -37,6 +37,7 @@ Public Class ThisAddIn
         Dim HeaderAndFooter As New ExcelHeaderAndFooter
         Globals.Ribbons.Ribbon1.grpXLHeader.Visible = True 'Headers apply to any workbook
         tskHaunchElevs = CustomTaskPanes.Add(New HaunchElevsTaskPane, "Top of Slab & Haunch Elevations")
+        tskStakingCoords = CustomTaskPanes.Add(New StakingCoordsTaskPane, "Staking Diagram Coordinates")
 
         AddHandler Application.WorkbookOpen, AddressOf Application_WorkbookOpen
         AddHandler Application.WorkbookActivate, Sub(Wb) RaiseEvent WorkbookActivate(Wb)

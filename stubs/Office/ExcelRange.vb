@@ -100,6 +100,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>Cells, or rows or columns for a Rows / Columns range.</summary>
         Public ReadOnly Property Count As Integer
             Get
+                If SpecialCellList IsNot Nothing Then Return SpecialCellList.Count
                 Select Case mKind
                     Case Kind.Rows : Return RowCount
                     Case Kind.Columns : Return ColumnCount
@@ -122,6 +123,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Cells As Range
             Get
+                If SpecialCellList IsNot Nothing Then Return Me
                 Return New Range(Worksheet, Row, Column, LastRow, LastColumn)
             End Get
         End Property
@@ -152,6 +154,11 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Private Function Cell(RowIndex As Object, ColumnIndex As Object) As Range
+            ' Columns("B") or Columns("A:R"): columns by letter.
+            If ColumnIndex Is Nothing AndAlso mKind = Kind.Columns AndAlso TypeOf RowIndex Is String AndAlso Not IsNumeric(RowIndex) Then
+                Dim letters = CStr(RowIndex).Split(":"c)
+                Return New Range(Worksheet, Row, Column + ColumnNumber(letters(0)) - 1, LastRow, Column + ColumnNumber(letters.Last()) - 1, Kind.Columns)
+            End If
             Dim i = CInt(RowIndex)
             If ColumnIndex Is Nothing Then
                 Select Case mKind

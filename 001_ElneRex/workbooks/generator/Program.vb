@@ -19,7 +19,8 @@ Module Program
         {"PileBents", AddressOf MakePileBents},
         {"CCS_Edge", AddressOf MakeEdgeStrip},
         {"BridgeDeckGrade", AddressOf MakeBridgeDeckGrade},
-        {"InteriorStrip", AddressOf MakeInteriorStrip}
+        {"InteriorStrip", AddressOf MakeInteriorStrip},
+        {"StakingCoords", AddressOf MakeStakingCoords}
     }
 
     Function Main(args As String()) As Integer
@@ -32,7 +33,7 @@ Module Program
     End Function
 
     ''' <summary>A new workbook with the custom properties the add-in recognises it by.</summary>
-    Function NewWorkbook(workbookID As String, Optional majorVersion As Integer = 1) As XLWorkbook
+    Function NewWorkbook(workbookID As String, Optional majorVersion As Integer = 2) As XLWorkbook
         Dim wb As New XLWorkbook()
         wb.CustomProperties.Add("Source", "EVTAZO_BridgeTools")
         wb.CustomProperties.Add("WorkbookID", workbookID)
