@@ -25,7 +25,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Public Sub BorderAround(Optional LineStyle As Object = Nothing, Optional Weight As Object = Nothing, Optional ColorIndex As Object = Nothing, Optional Color As Object = Nothing)
-            XLRange.Style.Border.OutsideBorder = Borders.ToStyle(If(LineStyle, XlLineStyle.xlContinuous), Weight)
+            Style.Border.OutsideBorder = Borders.ToStyle(If(LineStyle, XlLineStyle.xlContinuous), Weight)
         End Sub
 
         Public Property NumberFormat As Object
@@ -33,7 +33,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Return Worksheet.XL.Cell(Row, Column).Style.NumberFormat.Format
             End Get
             Set(value As Object)
-                XLRange.Style.NumberFormat.Format = CStr(value)
+                Style.NumberFormat.Format = CStr(value)
             End Set
         End Property
 
@@ -48,10 +48,10 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
             Set(value As Object)
                 Select Case CInt(value)
-                    Case Constants.xlCenter : XLRange.Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
-                    Case Constants.xlRight : XLRange.Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Right
-                    Case Constants.xlLeft : XLRange.Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Left
-                    Case Else : XLRange.Style.Alignment.Horizontal = XLAlignmentHorizontalValues.General
+                    Case Constants.xlCenter : Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
+                    Case Constants.xlRight : Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Right
+                    Case Constants.xlLeft : Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Left
+                    Case Else : Style.Alignment.Horizontal = XLAlignmentHorizontalValues.General
                 End Select
             End Set
         End Property
@@ -62,9 +62,9 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
             Set(value As Object)
                 Select Case CInt(value)
-                    Case Constants.xlCenter : XLRange.Style.Alignment.Vertical = XLAlignmentVerticalValues.Center
-                    Case Constants.xlTop : XLRange.Style.Alignment.Vertical = XLAlignmentVerticalValues.Top
-                    Case Else : XLRange.Style.Alignment.Vertical = XLAlignmentVerticalValues.Bottom
+                    Case Constants.xlCenter : Style.Alignment.Vertical = XLAlignmentVerticalValues.Center
+                    Case Constants.xlTop : Style.Alignment.Vertical = XLAlignmentVerticalValues.Top
+                    Case Else : Style.Alignment.Vertical = XLAlignmentVerticalValues.Bottom
                 End Select
             End Set
         End Property
@@ -74,7 +74,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Return Worksheet.XL.Cell(Row, Column).Style.Alignment.WrapText
             End Get
             Set(value As Object)
-                XLRange.Style.Alignment.WrapText = CBool(value)
+                Style.Alignment.WrapText = CBool(value)
             End Set
         End Property
 
@@ -132,7 +132,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
         Private ReadOnly Property Style As IXLFont
             Get
-                Return mRange.XLRange.Style.Font
+                Return mRange.Style.Font
             End Get
         End Property
         Private ReadOnly Property First As IXLFont
@@ -206,7 +206,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
         Private ReadOnly Property Fill As IXLFill
             Get
-                Return mRange.XLRange.Style.Fill
+                Return mRange.Style.Fill
             End Get
         End Property
         Private ReadOnly Property First As IXLFill
@@ -284,7 +284,7 @@ Namespace Microsoft.Office.Interop.Excel
         Private mWeight As Object = XlBorderWeight.xlThin
 
         Private Sub Apply()
-            Dim b = mRange.XLRange.Style.Border
+            Dim b = mRange.Style.Border
             Dim s = ToStyle(mLineStyle, mWeight)
             If mIndex Is Nothing Then
                 b.OutsideBorder = s : b.InsideBorder = s
@@ -295,8 +295,8 @@ Namespace Microsoft.Office.Interop.Excel
                 Case XlBordersIndex.xlEdgeRight : b.RightBorder = s
                 Case XlBordersIndex.xlEdgeTop : b.TopBorder = s
                 Case XlBordersIndex.xlEdgeBottom : b.BottomBorder = s
-                Case XlBordersIndex.xlInsideVertical : mRange.XLRange.Style.Border.InsideBorder = s
-                Case XlBordersIndex.xlInsideHorizontal : mRange.XLRange.Style.Border.InsideBorder = s
+                Case XlBordersIndex.xlInsideVertical : mRange.Style.Border.InsideBorder = s
+                Case XlBordersIndex.xlInsideHorizontal : mRange.Style.Border.InsideBorder = s
             End Select
         End Sub
 

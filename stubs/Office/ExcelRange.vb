@@ -73,6 +73,16 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        ''' <summary>The block's style: whole columns or rows style the columns or rows themselves, as Excel
+        ''' does, rather than each of their million cells.</summary>
+        Friend ReadOnly Property Style As IXLStyle
+            Get
+                If Row = 1 AndAlso LastRow = MaxRows Then Return Worksheet.XL.Columns(Column, LastColumn).Style
+                If Column = 1 AndAlso LastColumn = MaxColumns Then Return Worksheet.XL.Rows(Row, LastRow).Style
+                Return XLRange.Style
+            End Get
+        End Property
+
         Private ReadOnly Property RowCount As Integer
             Get
                 Return LastRow - Row + 1
