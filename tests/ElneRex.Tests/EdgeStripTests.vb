@@ -13,7 +13,7 @@ Public Class EdgeStripTests
     End Property
 
     Private Function Sheet(codeName As String) As Excel.Worksheet
-        Return Book.Worksheets.Cast(Of Excel.Worksheet)().Single(Function(ws) ws.CodeName = codeName)
+        Return TestHost.SheetByCodeName(Book, codeName)
     End Function
 
     Private Function Cell(codeName As String, name As String, Optional r As Integer = 1, Optional c As Integer = 1) As Object

@@ -11,10 +11,7 @@ Public Class HaunchElevsTests
     End Function
 
     Private Shared Function Sheet(host As ExcelHost.ExcelHost, codeName As String) As Excel.Worksheet
-        For Each ws As Excel.Worksheet In host.App.ActiveWorkbook.Worksheets
-            If ws.CodeName = codeName Then Return ws
-        Next
-        Return Nothing
+        Return TestHost.SheetByCodeName(host.App.ActiveWorkbook, codeName)
     End Function
 
     ''' <summary>The user goes to the DeckCrossSection sheet, where the pane (docked in a shown window, as

@@ -14,7 +14,7 @@ Public Class InteriorStripTests
     End Sub
 
     Private Function Sheet(codeName As String) As Excel.Worksheet
-        Return mWb.Worksheets.Cast(Of Excel.Worksheet)().Single(Function(s) s.CodeName = codeName)
+        Return TestHost.SheetByCodeName(mWb, codeName)
     End Function
 
     Private Function Cell(codeName As String, name As String, Optional r As Integer = 1, Optional c As Integer = 1) As Object

@@ -17,6 +17,11 @@ Friend Module TestHost
         End Get
     End Property
 
+    ''' <summary>The workbook's sheet of that CodeName, as the add-in finds its sheets.</summary>
+    Function SheetByCodeName(wb As Excel.Workbook, codeName As String) As Excel.Worksheet
+        Return wb.Worksheets.Cast(Of Excel.Worksheet)().Single(Function(ws) ws.CodeName = codeName)
+    End Function
+
     ''' <summary>Opens a copy (in a new temp folder) of a shipped workbook, so a test never changes it.</summary>
     Function OpenCopy(host As ExcelHost.ExcelHost, relativePath As String) As Excel.Workbook
         Dim folder = Path.Combine(Path.GetTempPath(), "ElneRexTests", Guid.NewGuid().ToString("N"))
