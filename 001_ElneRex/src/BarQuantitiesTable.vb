@@ -520,7 +520,7 @@ Public Class BarQuantitiesTable
                     LthTot += Dim1
                 Next
 
-                rgBarList.Cells(rwList, BarListColIDsEnum.Bar).Value = Txt
+                rgBarList.Cells(rwList, BarListColIDsEnum.Bar).Value = "'" & Txt
                 Dim bpc = GetBarProps(Tp)
                 ' Fix plus 1 always rounds the weight up to the next whole number, even when the
                 ' product is already whole. A product of 123.0 becomes 124.

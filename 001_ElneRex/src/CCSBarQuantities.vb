@@ -238,13 +238,14 @@ Class CCSBarQuantities
         Dim BarList As Range = WrkSht.Range("AnchorCell_BarList")
         Dim BarBends As Range = WrkSht.Range("AnchorCell_BarBends")
 
-        ' Order matters. Counts and sizes are written into the BarBends table, and the
+        ' Order matters. The sizes are copied from the strip workbooks before PopulateBarSizes reads
+        ' them. Counts and sizes are written into the BarBends table, and the
         ' BarDimensions sheet is refreshed, before PopulateBarLegDims reads leg lengths through
         ' GetSummaryTableDims. That sub fills the skew input columns that the loop below reads.
+        UpdateBarSizesTable()
         PopulateBarCounts(BridgeLth)
         PopulateBarSizes(BridgeLth)
         UpdateBarDimensionsTable()
-        UpdateBarSizesTable()
         PopulateBarLegDims(WrkSht, Val(BridgeLth))
 
         Dim TopPos, LeftPos, BotPos, quantityRows, NumCols
@@ -942,8 +943,8 @@ Class CCSBarQuantities
             Case Is = BarShapeID.Straight : Return 1
             Case Is = BarShapeID.Hairpin, BarShapeID.L_Shape, BarShapeID.SingleBend, BarShapeID.Varies : Return 2
             Case Is = BarShapeID.DoubleBend, BarShapeID.U_Shape, BarShapeID.LiftingHoop : Return 3
-            Case Is = BarShapeID.OpenStirrup : Return 4
-            ' Shapes not listed here, Closed Stirrup among them, return VariantType.Null, whose
+            Case Is = BarShapeID.OpenStirrup, BarShapeID.ClosedStirrup : Return 4
+            ' Shapes not listed here return VariantType.Null, whose
             ' numeric value is 1. A loop bounded by this result therefore sums only the first leg.
             Case Else : Return VariantType.Null
         End Select

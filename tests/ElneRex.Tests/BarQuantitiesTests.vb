@@ -19,10 +19,12 @@ Public Class BarQuantitiesTests
         Dim host As ExcelHost.ExcelHost = Nothing
         Dim ws = OpenBarList(host)
         Assert.True(Globals.Ribbons.Ribbon1.grpBarQuantitiesTable.Visible)
+        ws.Range("J6").Value = "e"
         Globals.Ribbons.Ribbon1.btnBarListTable_Update.PerformClick()
         ' Straight 30.5; L 25.25 + 2.25; U 2.5 + 3 + 2.5; Hairpin 2 x 4 + 1.5; Closed Stirrup 2 x 1.5 + 2 x 2 +
         ' 0.5 + 0.75; weight = whole part of bars x length x lb/ft, plus one.
-        Assert.Equal(New Object() {"5a1", 24.0, "30'-6""", 764.0}, Row(ws, 6))
+        ' A mark that reads as a number (5e1 = 50) stays text.
+        Assert.Equal(New Object() {"5e1", 24.0, "30'-6""", 764.0}, Row(ws, 6))
         Assert.Equal(New Object() {"6b1", 20.0, "27'-6""", 827.0}, Row(ws, 7))
         Assert.Equal(New Object() {"4c1", 40.0, "8'-0""", 214.0}, Row(ws, 8))
         Assert.Equal(New Object() {"5d1", 12.0, "9'-6""", 119.0}, Row(ws, 9))
@@ -145,6 +147,9 @@ Public Class BarQuantitiesTests
         Next
         Dim ws As Excel.Worksheet = wb.Worksheets("Bridge Lth 90")
         ws.Activate()
+        ' d2 made a closed stirrup with legs 2, 1.5, 2 and 1 ft.
+        ws.Range("U30").Value = "Closed Stirrup / Type 7"
+        ws.Range("AA30").Value = 1
         Globals.Ribbons.Ribbon1.btnCCStds_UpdateCurrentBridge.PerformClick()
 
         ' The 90' columns of the strip summaries are copied: interior Bot ES A "21.02 (21'-1)", edge Bot ES E
@@ -152,16 +157,19 @@ Public Class BarQuantitiesTests
         Dim dims = wb.Worksheets("Bar Dimensions")
         Assert.Equal("21.02 (21'-1)", dims.Range("E5").Value)
         Assert.Equal("22.41 (22'-5)", dims.Range("E24").Value)
-        ' a1 = Bot ES A up to the next inch + 3 in: 21.0833 + 0.25 = 21'-4"; 26 x 21.3333 x 1.502 = 833.1 -> 834.
-        Assert.Equal(New Object() {"6a1", 26.0, "21'-4""", 834.0}, Bar(ws, 6))
-        ' a8 = Bot ES E (edge) the same way: 22.4167 + 0.25 = 22'-8"; 27 x 22.6667 x 1.502 = 919.2 -> 920.
+        ' a1 = Bot ES A up to the next inch + 3 in: 21.0833 + 0.25 = 21'-4"; its size is the interior #9 copied
+        ' first: 26 x 21.3333 x 3.400 = 1885.9 -> 1886.
+        Assert.Equal(New Object() {"9a1", 26.0, "21'-4""", 1886.0}, Bar(ws, 6))
+        ' a8 = Bot ES E (edge) the same way, size the edge #6: 22.4167 + 0.25 = 22'-8"; 27 x 22.6667 x 1.502 = 919.2 -> 920.
         Assert.Equal(New Object() {"6a8", 27.0, "22'-8""", 920.0}, Bar(ws, 13))
-        ' b1 is L shaped: Top Abut. A "3.06 (3'-1)" -> 3.0833 + 0.25 + 2.25 = 5'-7"; 23 x 5.5833 x 1.043 -> 134.
-        Assert.Equal(New Object() {"5b1", 23.0, "5'-7""", 134.0}, Bar(ws, 15))
+        ' b1 is L shaped: Top Abut. A "3.06 (3'-1)" #6 -> 3.0833 + 0.25 + 2.25 = 5'-7"; 23 x 5.5833 x 1.502 -> 193.
+        Assert.Equal(New Object() {"6b1", 23.0, "5'-7""", 193.0}, Bar(ws, 15))
         ' Transverse bars keep their own legs per skew; a "-" count prints "-".
         Assert.Equal(New Object() {"5c1", 83.0, "61'-1""", 5288.0}, Bar(ws, 27, 45))
         Assert.Equal(New Object() {"5c2", "-", "-", "-"}, Bar(ws, 28, 45))
-        ' The copied sizes (interior Bot ES A #9, edge top end span #5 at 90') give the a / b sizes of the next update.
+        ' A closed stirrup has four legs, 1 and 2 twice: 2 x 2 + 2 x 1.5 + 2 + 1 = 10'-0"; 6 x 10 x 0.668 = 40.1 -> 41.
+        Assert.Equal(New Object() {"4d2", 6.0, "10'-0""", 41.0}, Bar(ws, 30))
+        ' The copied sizes (interior Bot ES A #9, edge top end span #5 at 90') are the a / b sizes used above.
         Assert.Equal(9.0, wb.Worksheets("Bar Sizes").Range("C7").Value)
         Assert.Equal(5.0, wb.Worksheets("Bar Sizes").Range("J19").Value)
 
@@ -170,7 +178,7 @@ Public Class BarQuantitiesTests
         Assert.Equal(1, ws.Shapes.Count)
         Assert.Equal(25, pics.Count)
         Assert.EndsWith("BarBend_L_Shape.bmp", pics.Item(10).SourceFile)
-        Assert.EndsWith("BarBend_U_Shape.bmp", pics.Item(25).SourceFile)
+        Assert.EndsWith("BarBend_Closed_Stirrup.bmp", pics.Item(25).SourceFile)
     End Sub
 
     <Fact>
