@@ -159,7 +159,7 @@ Partial Public Class HaunchElevsTaskPane
                 LftElev = TestLftElev - Haunch_LftBrg / 12 - SlabDepth / 12      'Consider the beam haunch directly in the beam elevs, so it will be reflected in the elev table
 
                 'Get the rgtElev
-                RgtElev = LftElev + SpanLth * BLSlope
+                RgtElev = TestRgtElev - Haunch_RgtBrg / 12 - SlabDepth / 12
 
                 'Use left and right cols
                 BeamSeatElev = LftElev - BeamHgt - BrgHt_LeftSide / 12      'The beam seat elevs calc'd here are used to output the elevation table

@@ -292,6 +292,8 @@ Public Class HaunchElevsTests
         Dim host As ExcelHost.ExcelHost = Nothing
         Open(host)
         Dim et = Sheet(host, "tabElevTables")
+        ' Span 1's haunch at the right bearing: 1.5 in.
+        Sheet(host, "tabInput_Span").Range("S2").Value = 1.5
         et.Activate()
         Assert.Equal("Top of Slab Elevations - Span 1", et.Range("C2").Value)
         Assert.Equal("Beam 1", et.Range("B6").Value)
@@ -304,6 +306,8 @@ Public Class HaunchElevsTests
         ' Seats: less haunch (1.25 in), slab, beam (3.75 ft) and bearing (2 in).
         Assert.Equal("Beam Seat Elevations", et.Range("C20").Value)
         Assert.Equal(101.8375 - 1.25 / 12 - 8 / 12 - 3.75 - 2 / 12, et.Range("C23").Value, 6)
+        ' The right seat takes the right haunch under the top of slab at the right bearing.
+        Assert.Equal(CDbl(et.Range("M6").Value) - 1.5 / 12 - 8 / 12 - 3.75 - 2 / 12, et.Range("D23").Value, 6)
     End Sub
 
     <Fact>
