@@ -444,23 +444,23 @@ Public Class FindIntersectionClass
         If c2 > 0.001 * S * S2 Then
             '---NOT parallel... perform intersection analysis. 
             't and s are the two parameters of the intersection.
-            'Valid t values must be in between zero and one, and s 
-            'is meaningful only if s >= 0.
+            'Valid s values must be in between zero and one, and t 
+            'is meaningful only if t >= 0.
             t = (a * d1.y - b * d1.x) / c
-            ' sVal is in units of |d1|. The snap below is absolute in those units: any |sVal|
-            ' under 0.01, e.g. -0.005, becomes 0 and passes the sVal >= 0 test.
+            ' t is in units of |d0|. The snap below is absolute in those units: any |t|
+            ' under 0.01, e.g. -0.005, becomes 0 and passes the t >= 0 test.
             sVal = (a * d0.y - b * d0.x) / c
             'there must a check here to avoid extermely small errors.
-            If Math.Abs(sVal) < 0.01 Then sVal = 0
+            If Math.Abs(t) < 0.01 Then t = 0
             'Notes:
             'PI, t and s values are meaningful only if c is nonzero.
             'The segment only intersects in its real parts, no extentions
             'to the other side of the initial and end points should be 
             'interfared into the definition of segment.
-            'For the segment to be intersected by the ray... t must be 
-            'in between 0 and 1 AND s must not be less than zero... 
-            'therefore the s = 0 is included.
-            If t < 0 Or t > 1 Or sVal < 0 Then
+            'For the segment to be intersected by the ray... s must be 
+            'in between 0 and 1 AND t must not be less than zero... 
+            'therefore the t = 0 is included.
+            If sVal < 0 Or sVal > 1 Or t < 0 Then
                 'ray and segment are NOT parallel and NO intersection
                 'point exists either. So no intersection point exists
                 'in here. PI = 0... so do nothing else here except 

@@ -147,13 +147,13 @@ Public Class NewtonPolynomialClass
             x2 = mxValues(n - 1) - 2 * h
             'd[x0]/dx = (-3.f(x0)+ 4.f(x1)- f(x2)) / (2.h)
             h = h * -1
-        ElseIf Math.Abs(Abscissa - mxValues(0)) <= 2 * h Then
+        ElseIf Math.Abs(Abscissa - mxValues(1)) <= 2 * h Then
             'if x is almost start_point, check the order of given data 
             'points and shift by forward difference... if needed...
-            If mxValues(0) > mxValues(1) Then h = h * -1
-            x0 = mxValues(0)
-            x1 = mxValues(0) + h
-            x2 = mxValues(0) + 2 * h
+            If mxValues(1) > mxValues(2) Then h = h * -1
+            x0 = mxValues(1)
+            x1 = mxValues(1) + h
+            x2 = mxValues(1) + 2 * h
             'd[x0]/dx = (-3.f(x0)+ 4.f(x1) - f(x2))/(2.h)
         Else
             ' Elsewhere the forward three-point formula is used at Abscissa itself, sampling up to
