@@ -142,9 +142,9 @@ Partial Public Class StakingCoordsTaskPane
             Loop
             With PI_Class
                 Calced_TanLength = Format((.Item(i).TanLth), "0.0000")
-                CurveNum = Format(i - 1, "##")
+                CurveNum = Format(i, "##")
                 BasLinLength = Format((.Item(i - 1).BasLinLth), "0.0000")
-                PINumber = Format(i, "##")
+                PINumber = Format(i + 1, "##")
 
                 msg2 = "Tangent Length Violation occured in the Alignment:" & Chr(13) & Chr(10) & Chr(39) & Alignment_ID & Chr(39) & "." & Chr(13) & Chr(10) & Chr(13) & Chr(10)
                 msg3 = "The calculated Tangent Length of " & Calced_TanLength & ", for Curve No. " & CurveNum & Chr(13) & Chr(10) & _

@@ -256,7 +256,9 @@ Partial Public Class StakingCoordsTaskPane
                 Dim StationID As Object = IDRange.Item(i, 1).value
                 Dim OffsetPtID As Object = PtIDRange.Item(i, 1).value
                 PCTCurveFound = False
-                PISegmentFound = True
+                ' A row whose station is off the alignment is reported as when every station is off.
+                PISegmentFound = Sta >= objAlignIntersectPoints(0).PIsta And Sta <= objAlignIntersectPoints(objAlignIntersectPoints.Count - 1).PIsta
+                If Not PISegmentFound Then ErrorReport.HasError = True : ErrorReport.StaNotOnAlign = True : Exit Function
                 For idx = 2 To objAlignIntersectPoints.Count - 1
                     If objAlignIntersectPoints(idx - 1).Radius > 0 AndAlso Sta >= objAlignIntersectPoints(idx - 1).PCsta AndAlso Sta <= objAlignIntersectPoints(idx - 1).PTsta Then PCTCurveFound = True : Exit For
                 Next idx
@@ -293,13 +295,12 @@ Partial Public Class StakingCoordsTaskPane
                         GeometryUtilities.LocateOffsetPtFromAlign(objAlignIntersectPoints, Sta, UnitOffset, AlignPtX, AlignPtY, OffsetPtX, OffsetPtY, StaOnHorzAlign)
                         DirX = OffsetPtX - AlignPtX
                         DirY = OffsetPtY - AlignPtY
-                        BrgAngle = Math.Atan(DirY / DirX)
+                        BrgAngle = Math.Atan2(DirY, DirX)
                         SkewedBrgAngle = BrgAngle + skew * Math.PI / 180
-                        ' Atan only returns angles from -90 to +90 degrees. Multiplying by the
-                        ' sign of DirX flips the direction back into the left half-plane when DirX
-                        ' is negative.
-                        CosBrgAngle = Math.Cos(SkewedBrgAngle) * Math.Sign(DirX)
-                        SinBrgAngle = Math.Sin(SkewedBrgAngle) * Math.Sign(DirX)
+                        ' Atan2 returns the full-circle angle of (DirX, DirY), -180 to +180 degrees,
+                        ' in every quadrant and also due north or south, where DirX is 0.
+                        CosBrgAngle = Math.Cos(SkewedBrgAngle)
+                        SinBrgAngle = Math.Sin(SkewedBrgAngle)
 
                         If Double.IsNaN(SkewedBrgAngle) Then
                             OffsetPtX = AlignPtX
@@ -351,12 +352,11 @@ Partial Public Class StakingCoordsTaskPane
                             dY = dY - AlignPtY
                             DirX = dX / Math.Sqrt(dX ^ 2 + dY ^ 2)
                             DirY = dY / Math.Sqrt(dX ^ 2 + dY ^ 2)
-                            ' Atan plus the sign of DirX recovers the full direction, as in the
-                            ' non-parallel case.
-                            BrgAngle = Math.Atan(DirY / DirX)
+                            ' Atan2 gives the full-circle direction, as in the non-parallel case.
+                            BrgAngle = Math.Atan2(DirY, DirX)
                             SkewedBrgAngle = BrgAngle + skew * Math.PI / 180
-                            CosBrgAngle = Math.Cos(SkewedBrgAngle) * Math.Sign(DirX)
-                            SinBrgAngle = Math.Sin(SkewedBrgAngle) * Math.Sign(DirX)
+                            CosBrgAngle = Math.Cos(SkewedBrgAngle)
+                            SinBrgAngle = Math.Sin(SkewedBrgAngle)
 
                             If Double.IsNaN(SkewedBrgAngle) Then
                                 OffsetPtX = ParallelPtX

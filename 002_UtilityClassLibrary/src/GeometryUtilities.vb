@@ -7,14 +7,16 @@ Public Module GeometryUtilities
 
     ''' <summary>
     ''' A station written "123+45.67" (hundreds of feet, then feet) as feet, 12345.67; a plain number
-    ''' (or numeric text) is returned as it is.
+    ''' (or numeric text) is returned as it is, and text that is neither (or none) gives 0.
     ''' </summary>
     Public Function StaToDbl(ByVal Station As Object) As Double
+        Const Styles As NumberStyles = NumberStyles.Float Or NumberStyles.AllowThousands
         Dim Text As String = CStr(Station).Trim()
         Dim PlusAt As Integer = Text.IndexOf("+"c)
-        If PlusAt < 0 Then Return Double.Parse(Text, CultureInfo.InvariantCulture)
-        Dim Hundreds As Double = Double.Parse(Text.Substring(0, PlusAt), CultureInfo.InvariantCulture)
-        Dim Feet As Double = Double.Parse(Text.Substring(PlusAt + 1), CultureInfo.InvariantCulture)
+        Dim Hundreds, Feet As Double
+        If PlusAt < 0 Then Return If(Double.TryParse(Text, Styles, CultureInfo.InvariantCulture, Hundreds), Hundreds, 0)
+        If Not Double.TryParse(Text.Substring(0, PlusAt), Styles, CultureInfo.InvariantCulture, Hundreds) Then Return 0
+        If Not Double.TryParse(Text.Substring(PlusAt + 1), Styles, CultureInfo.InvariantCulture, Feet) Then Return 0
         Return If(Text.StartsWith("-"), Hundreds * 100 - Feet, Hundreds * 100 + Feet)
     End Function
 

@@ -125,8 +125,69 @@ Public Class StakingCoordsTests
         Assert.Equal({"-", 3014.105}, {rep.Cells(7, 6).Value, Math.Round(CDbl(rep.Cells(7, 5).Value), 3)})
         ' A tangent longer than its base line is reported, and no sheet is added.
         main.Range("AnchorCell_HorzAlign").Item(3, 4).Value = 2000
-        Assert.Contains("exceeds the available Base Line Segment Length of 600.0000", Click(pane.btnAlignReport).Single())
+        Assert.Contains("Length of 828.4271, for Curve No. 1" & vbCrLf & "exceeds the available Base Line Segment Length of 600.0000" & vbCrLf &
+                        "between PI Points No.s 1 and 2", Click(pane.btnAlignReport).Single())
         Assert.Equal(4, main.Parent.Sheets.Count)
+    End Sub
+
+    ''' <summary>
+    ''' An alignment of one's own: PIs (x1, y1), (2300,1400) R 300, (2900,1575) from station 25+00; the
+    ''' five rows at the stations given, 12 ft left without skew.
+    ''' </summary>
+    Private Shared Function OpenOwnAlignment(ByRef pane As StakingCoordsTaskPane, ByRef main As Excel.Worksheet,
+                                             x1 As Double, y1 As Double, stations As Double(,)) As ExcelHost.ExcelHost
+        Dim host = Open(pane, main)
+        host.App.InputBoxHandler = Function(prompt, title, def) "3"
+        Using d As New FormDriver
+            d.AnswerMessage("OK")
+            pane.btnNumPIs.PerformClick()
+        End Using
+        main.Range("AnchorCell_HorzAlign").Offset(1, 1).Resize(3, 3).Value = {{x1, y1, 0}, {2300, 1400, 300}, {2900, 1575, 0}}
+        pane.txtInitialSta.Text = "25+00"
+        Dim rows = main.Range("AnchorCell_StaOffsets").Offset(1, 2)
+        rows.Resize(5, 1).Value = stations
+        rows.Offset(0, 2).Resize(5, 1).Value = -12
+        rows.Offset(0, 3).Resize(5, 1).Value = 0
+        Return host
+    End Function
+
+    <Fact>
+    Public Sub OffsetsFromAnEastWestTangentGoDueNorthOrSouth()
+        Dim pane As StakingCoordsTaskPane = Nothing, main As Excel.Worksheet = Nothing
+        Dim host = OpenOwnAlignment(pane, main, 1800, 1400, {{2600.0}, {2700}, {2800}, {2900}, {3000}})
+        ' 27+00 is 200 ft east of PI 1: 12 ft left is 12 ft north.
+        Assert.Empty(Click(pane.btnUpdateOutput))
+        Dim o = main.Range("AnchorCell_Output")
+        Assert.Equal({2000.0, 1412.0}, {Math.Round(CDbl(o.Item(2, 7).Value), 6), Math.Round(CDbl(o.Item(2, 8).Value), 6)})
+        ' Taken from a parallel alignment 10 ft right (south), it lies 2 ft north.
+        pane.chkParallelAlign.Checked = True
+        pane.txtParallelAlignID.Text = "PA-1"
+        pane.txtParallelAlignOffset.Text = "10"
+        Assert.Empty(Click(pane.btnUpdateOutput))
+        Assert.Equal({2000.0, 1402.0}, {Math.Round(CDbl(o.Item(2, 7).Value), 6), Math.Round(CDbl(o.Item(2, 8).Value), 6)})
+    End Sub
+
+    <Fact>
+    Public Sub AStationPastTheEndAmongGoodRowsIsReportedAndGetsNoCoordinates()
+        Dim pane As StakingCoordsTaskPane = Nothing, main As Excel.Worksheet = Nothing
+        Dim host = OpenOwnAlignment(pane, main, 2000, 1000, {{2600.0}, {2700}, {3700}, {3000}, {3300}})
+        ' The alignment ends at 36+18.05.
+        Assert.Equal("Bridge Tools: Station not located on Alignment.", Click(pane.btnUpdateOutput).Single())
+        Assert.Null(main.Range("AnchorCell_Output").Item(3, 7).Value)
+    End Sub
+
+    <Fact>
+    Public Sub AnInitialStationThatIsNotAStationReadsAsZero()
+        Dim pane As StakingCoordsTaskPane = Nothing, main As Excel.Worksheet = Nothing
+        Dim host = Open(pane, main)
+        pane.txtInitialSta.Text = "abc"
+        GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pane.txtInitialSta, {EventArgs.Empty})
+        Assert.Equal("abc", pane.txtInitialSta.Text)
+        ' Left empty, stations run from 0+00: 28+00 is past the end (20+14.105).
+        pane.txtInitialSta.Text = ""
+        Assert.Equal("Bridge Tools: Station not located on Alignment.", Click(pane.btnUpdateOutput).Single())
+        Assert.Empty(Click(pane.btnAlignReport))
+        Assert.Equal(0.0, DirectCast(main.Parent.Sheets("Alignment Details 1"), Excel.Worksheet).Cells(4, 5).Value)
     End Sub
 
     <Fact>
