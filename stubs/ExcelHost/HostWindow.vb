@@ -110,7 +110,7 @@ Public Class HostWindow
                 mRibbon.Controls.Add(New Label With {.Text = ribbonTab.Label, .AutoSize = True, .Font = New Font(Font, FontStyle.Bold), .Margin = New Padding(6, 20, 6, 0)})
                 For Each group In ribbonTab.Groups
                     Dim box As New GroupBox With {.Text = group.Label, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .MaximumSize = New Size(0, 125)}
-                    Dim flow As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .FlowDirection = FlowDirection.TopDown, .MaximumSize = New Size(0, 105)}
+                    Dim flow As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .FlowDirection = FlowDirection.TopDown, .MinimumSize = New Size(0, 105), .MaximumSize = New Size(0, 105)}
                     box.Controls.Add(flow)
                     AddItems(flow, group.Items)
                     mControls.Add(New KeyValuePair(Of RibbonControl, Control)(group, box))
@@ -136,7 +136,7 @@ Public Class HostWindow
                 AddHandler combo.KeyDown, Sub(s, e)
                                               If e.KeyCode = Keys.Enter Then Run(Sub() cbo.PerformTextChanged(combo.Text))
                                           End Sub
-                ctl = New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.LeftToRight, .Margin = New Padding(0)}
+                ctl = New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.LeftToRight, .WrapContents = False, .Margin = New Padding(0)}
                 ctl.Controls.Add(New Label With {.Text = cbo.Label, .AutoSize = True, .Margin = New Padding(3, 6, 0, 0)})
                 ctl.Controls.Add(combo)
                 mCombos(cbo) = combo
@@ -227,8 +227,9 @@ Public Class HostWindow
         For Each pane In shown
             Dim holder As New Panel With {.Dock = DockStyle.Right, .Width = pane.Width}
             pane.Control.Dock = DockStyle.Fill
+            pane.Control.AutoScroll = True
             holder.Controls.Add(pane.Control)
-            holder.Controls.Add(New Label With {.Text = pane.Title, .Dock = DockStyle.Top, .Font = New Font(Font, FontStyle.Bold)})
+            holder.Controls.Add(New Label With {.Text = pane.Title, .Dock = DockStyle.Top, .Font = New Font(Font, FontStyle.Bold), .UseMnemonic = False})
             mPanes.Controls.Add(holder)
         Next
     End Sub
