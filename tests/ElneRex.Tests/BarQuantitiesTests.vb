@@ -148,14 +148,14 @@ Public Class BarQuantitiesTests
         Globals.Ribbons.Ribbon1.btnCCStds_UpdateCurrentBridge.PerformClick()
 
         ' The 90' columns of the strip summaries are copied: interior Bot ES A "21.02 (21'-1)", edge Bot ES E
-        ' "22.41 (22'-5)" (the edge strip has no Bot ES D up to 110, so this bridge has no a10).
+        ' "23.59 (23'-8)" with epoxy bars (the edge strip has no Bot ES D up to 110, so this bridge has no a10).
         Dim dims = wb.Worksheets("Bar Dimensions")
         Assert.Equal("21.02 (21'-1)", dims.Range("E5").Value)
-        Assert.Equal("22.41 (22'-5)", dims.Range("E24").Value)
+        Assert.Equal("23.59 (23'-8)", dims.Range("E24").Value)
         ' a1 = Bot ES A up to the next inch + 3 in: 21.0833 + 0.25 = 21'-4"; 26 x 21.3333 x 1.502 = 833.1 -> 834.
         Assert.Equal(New Object() {"6a1", 26.0, "21'-4""", 834.0}, Bar(ws, 6))
-        ' a8 = Bot ES E (edge) the same way: 22.4167 + 0.25 = 22'-8"; 27 x 22.6667 x 1.502 = 919.2 -> 920.
-        Assert.Equal(New Object() {"6a8", 27.0, "22'-8""", 920.0}, Bar(ws, 13))
+        ' a8 = Bot ES E (edge) the same way: 23.6667 + 0.25 = 23'-11"; 27 x 23.9167 x 1.502 = 969.9 -> 970.
+        Assert.Equal(New Object() {"6a8", 27.0, "23'-11""", 970.0}, Bar(ws, 13))
         ' b1 is L shaped: Top Abut. A "3.06 (3'-1)" -> 3.0833 + 0.25 + 2.25 = 5'-7"; 23 x 5.5833 x 1.043 -> 134.
         Assert.Equal(New Object() {"5b1", 23.0, "5'-7""", 134.0}, Bar(ws, 15))
         ' Transverse bars keep their own legs per skew; a "-" count prints "-".

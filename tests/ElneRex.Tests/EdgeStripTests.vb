@@ -31,6 +31,7 @@ Public Class EdgeStripTests
         Assert.Equal("Sample Engineering - Jane Doe", Book.CustomDocumentProperties("IssuedTo").Value)
         Assert.Equal("70", Ribbon.cboBridgeLths_Edge.Text)
         Assert.Equal("40", Ribbon.cboRdwyWidth_Edge.Text)
+        Assert.Equal(Ribbon.cboEpoxyBars_Edge.Text, Cell("tabEdgeStrip", "EpoxyBars"))
         Assert.Equal(14.5, Cell("tabEdgeStrip", "SlabDepth"))
         Assert.Equal("Bar Sizes - 70' Bridge - J40", Cell("tabResults", "BarSizeHeader"))
         Assert.Matches("^\d+\.\d\d \(\d+'-\d+\)$", CStr(Cell("tabResults", "Bot_MS_E")))
@@ -53,10 +54,10 @@ Public Class EdgeStripTests
         Assert.Equal(30.0, Cell("tabEdgeStrip", "RdwyWidth"))
         Assert.Equal("Bar Sizes - 70' Bridge - J30", Cell("tabResults", "BarSizeHeader"))
 
-        Ribbon.cboEpoxyBars_Edge.PerformTextChanged("Yes")
-        Assert.Equal("Yes", Cell("tabEdgeStrip", "EpoxyBars"))
-        ' Bottom lap of #6 bars, epoxy with 1.5 in cover (< 3 db): 54 in x 0.4 x 1.5 = 32.4 in.
-        Assert.Equal(2.7, CDbl(Cell("tabIntrmdResults", "LapA_Bot", 1, 2)), 3)
+        Ribbon.cboEpoxyBars_Edge.PerformTextChanged("No")
+        Assert.Equal("No", Cell("tabEdgeStrip", "EpoxyBars"))
+        ' Bottom lap of #6 bars, uncoated (the workbook ships epoxy, 54 in x 0.4 x 1.5): 54 in x 0.4 = 21.6 in.
+        Assert.Equal(1.8, CDbl(Cell("tabIntrmdResults", "LapA_Bot", 1, 2)), 3)
 
         Ribbon.cboBridgeLths_Edge.PerformTextChanged("120")
         Assert.Equal(20.0, Cell("tabEdgeStrip", "SlabDepth"))
@@ -166,11 +167,13 @@ Public Class EdgeStripTests
         Sheet("tabBarSizes").Range("TopBars_Pier").Item(1, 2).Value = 6
         Dim bot = Sheet("tabIntrmdResults").Range("Capacities_BotBars")
         Dim top = Sheet("tabIntrmdResults").Range("Capacities_TopBars")
-        ' Main span bottom bar: between its two cut-offs plus ld of a #6 bottom bar (21.6 in) at each end.
-        Dim botMS = CDbl(bot.Item(3, 7).Value) - CDbl(bot.Item(3, 6).Value) + 2 * 1.8
+        ' Main span bottom bar: between its two cut-offs plus ld of an epoxy #6 bottom bar at each end:
+        ' 1.5 in cover < 3 db gives 1.5, so 54 in x 0.4 x 1.5 = 32.4 in.
+        Dim botMS = CDbl(bot.Item(3, 7).Value) - CDbl(bot.Item(3, 6).Value) + 2 * 2.7
         Assert.InRange(Feet(Cell("tabResults", "Bot_MS_E")), botMS - 0.006, botMS + 0.006)
-        ' Main span top bar: from the pier past its cut-off plus ld of a #6 top bar (21.6 in).
-        Dim topMS = CDbl(top.Item(1, 8).Value) + 1.8
+        ' Main span top bar: from the pier past its cut-off plus ld of an epoxy #6 top bar at 5 in spacing:
+        ' clear 4.25 in <= 6 db gives 1.5 (no top-bar factor: 11 in of concrete below), so 32.4 in.
+        Dim topMS = CDbl(top.Item(1, 8).Value) + 2.7
         Assert.InRange(Feet(Cell("tabResults", "Top_MS_E")), topMS - 0.006, topMS + 0.006)
     End Sub
 End Class

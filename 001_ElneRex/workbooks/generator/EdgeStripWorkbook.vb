@@ -45,7 +45,7 @@ Module EdgeStripWorkbook
         es.Range("B2:B5").Value = 0
         es.Cell("B6").Value = 40
         es.Cell("B7").FormulaA1 = "B6+3.1667"
-        es.Cell("B8").Value = "No"
+        es.Cell("B8").Value = "Yes"
         es.Cell("B9").Value = "STR I"
         es.Cell("B10").Value = "STR I Limit State"
         es.Cell("B11").Value = 1.25 : es.Cell("B12").Value = 1.5 : es.Cell("B13").Value = 1.75 : es.Cell("B14").Value = 1.2
