@@ -409,6 +409,11 @@ Namespace Microsoft.Office.Interop.Excel
             Get
                 Dim cell = Worksheet.XL.Cell(Row, Column)
                 Try
+                    If WorkbookFunctions.Uses(cell) Then
+                        Dim v = WorkbookFunctions.Evaluate(cell), fmt = cell.Style.NumberFormat.Format
+                        If TypeOf v IsNot Double Then Return "#VALUE!"
+                        Return If(fmt = "", CDbl(v).ToString("G10"), New ExcelNumberFormat.NumberFormat(fmt).Format(v, CultureInfo.CurrentCulture))
+                    End If
                     Return cell.GetFormattedString()
                 Catch ex As Exception
                     Return "#VALUE!"
