@@ -134,8 +134,8 @@ Public Class StakingCoordsTests
     ''' An alignment of one's own: PIs (x1, y1), (2300,1400) R 300, (2900,1575) from station 25+00; the
     ''' five rows at the stations given, 12 ft left without skew.
     ''' </summary>
-    Private Shared Function OpenOwnAlignment(ByRef pane As StakingCoordsTaskPane, ByRef main As Excel.Worksheet,
-                                             x1 As Double, y1 As Double, stations As Double(,)) As ExcelHost.ExcelHost
+    Private Shared Sub OpenOwnAlignment(ByRef pane As StakingCoordsTaskPane, ByRef main As Excel.Worksheet,
+                                        x1 As Double, y1 As Double, stations As Double(,))
         Dim host = Open(pane, main)
         host.App.InputBoxHandler = Function(prompt, title, def) "3"
         Using d As New FormDriver
@@ -148,13 +148,12 @@ Public Class StakingCoordsTests
         rows.Resize(5, 1).Value = stations
         rows.Offset(0, 2).Resize(5, 1).Value = -12
         rows.Offset(0, 3).Resize(5, 1).Value = 0
-        Return host
-    End Function
+    End Sub
 
     <Fact>
     Public Sub OffsetsFromAnEastWestTangentGoDueNorthOrSouth()
         Dim pane As StakingCoordsTaskPane = Nothing, main As Excel.Worksheet = Nothing
-        Dim host = OpenOwnAlignment(pane, main, 1800, 1400, {{2600.0}, {2700}, {2800}, {2900}, {3000}})
+        OpenOwnAlignment(pane, main, 1800, 1400, {{2600.0}, {2700}, {2800}, {2900}, {3000}})
         ' 27+00 is 200 ft east of PI 1: 12 ft left is 12 ft north.
         Assert.Empty(Click(pane.btnUpdateOutput))
         Dim o = main.Range("AnchorCell_Output")
@@ -170,7 +169,7 @@ Public Class StakingCoordsTests
     <Fact>
     Public Sub AStationPastTheEndAmongGoodRowsIsReportedAndGetsNoCoordinates()
         Dim pane As StakingCoordsTaskPane = Nothing, main As Excel.Worksheet = Nothing
-        Dim host = OpenOwnAlignment(pane, main, 2000, 1000, {{2600.0}, {2700}, {3700}, {3000}, {3300}})
+        OpenOwnAlignment(pane, main, 2000, 1000, {{2600.0}, {2700}, {3700}, {3000}, {3300}})
         ' The alignment ends at 36+18.05.
         Assert.Equal("Bridge Tools: Station not located on Alignment.", Click(pane.btnUpdateOutput).Single())
         Assert.Null(main.Range("AnchorCell_Output").Item(3, 7).Value)
@@ -179,7 +178,7 @@ Public Class StakingCoordsTests
     <Fact>
     Public Sub AnInitialStationThatIsNotAStationReadsAsZero()
         Dim pane As StakingCoordsTaskPane = Nothing, main As Excel.Worksheet = Nothing
-        Dim host = Open(pane, main)
+        Open(pane, main)
         pane.txtInitialSta.Text = "abc"
         GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pane.txtInitialSta, {EventArgs.Empty})
         Assert.Equal("abc", pane.txtInitialSta.Text)
