@@ -323,7 +323,7 @@ Friend Class CheckHorzAlign
                 HorzAlign(i - 1).Run = Xi_y
 
                 If i > 1 Then
-                    If HorzAlign(i).TanLth - HorzAlign(i - 1).BasLinLth >= 0.000005 Then
+                    If If(HorzAlign(i).SpiralLth > 0, LT, ST) - HorzAlign(i - 1).BasLinLth >= 0.000005 Then
                         blnTanLthViolation = True
                         GoTo ExitFunk
                     End If
