@@ -165,26 +165,34 @@ Class DevelopmentLth
         End With
 
 
+        bp = GetBarProps(lBar1)
         BarArea = BarPropertiesClass.Area
+        cDevLth = BarPropertiesClass.Dia
         ' A pier bar of 0 means the adjacent and lap bar areas are added, and the label lists
         ' both.
         If Bar1 = 0 Then
+            bp = GetBarProps(Bar2)
             BarArea += BarPropertiesClass.Area
             m = Bar2 & "," & lBar1
-            cDevLth = Math.Max(BarPropertiesClass.Dia, BarPropertiesClass.Dia)
+            cDevLth = Math.Max(BarPropertiesClass.Dia, cDevLth)
         ElseIf Not IsNumeric(Bar2) And Not IsNumeric(lBar1) Then
+            bp = GetBarProps(Bar1)
             m = Bar1
             BarArea = BarPropertiesClass.Area
             cDevLth = BarPropertiesClass.Dia
         ElseIf Not IsNumeric(Bar2) Then
+            bp = GetBarProps(Bar1)
             m = Bar1
             BarArea = BarPropertiesClass.Area
             cDevLth = BarPropertiesClass.Dia
         Else
+            bp = GetBarProps(Bar2)
             m = Bar2 & "," & Bar1
             BarArea = BarPropertiesClass.Area
+            cDevLth = BarPropertiesClass.Dia
+            bp = GetBarProps(Bar1)
             BarArea += BarPropertiesClass.Area
-            cDevLth = Math.Max(BarPropertiesClass.Dia, BarPropertiesClass.Dia)
+            cDevLth = Math.Max(BarPropertiesClass.Dia, cDevLth)
         End If
         Bars = lBar1
         bp = GetBarProps(lBar1)
