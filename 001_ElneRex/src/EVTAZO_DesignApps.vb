@@ -121,7 +121,7 @@ Public Class EVTAZO_DesignApps
         Try
             XL.Workbooks.Open(WorkbookPath)
         Catch ex As Exception
-            Stop
+            MsgBox("Unable to open " & WorkbookPath & ": " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
     Private Sub VersionUpdate(ActiveWorkbook As Microsoft.Office.Interop.Excel.Workbook)
