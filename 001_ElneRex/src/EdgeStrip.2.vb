@@ -17,9 +17,11 @@ Partial Public Class EdgeStrip
         Dim MyRibbon As BridgeToolsRibbon = Globals.Ribbons.Ribbon1
 
         'You must add a Source, WorkbookID, Major and Minor versions. Next you make it so that it wont crash. You check for the workbook ID. 
+        ' The edge group is hidden first, so these early exits leave it hidden for workbooks from
+        ' another source.
+        MyRibbon.grpSlabStds_Edge.Visible = False
         If IsNothing(Ribbon.Source) Then Exit Sub
-        ' Workbooks not produced by this tool are left alone: no properties are stamped and the
-        ' edge group's visibility is not changed.
+        ' Workbooks not produced by this tool are left alone: no properties are stamped.
         If Ribbon.Source <> "EVTAZO_BridgeTools" Then Exit Sub
         If IsNothing(Ribbon.WorkbookID) Then Exit Sub
         ' Only the "CCS_Edge" workbook ID shows the edge tools; any other ID from the same source
@@ -31,9 +33,9 @@ Partial Public Class EdgeStrip
         Dim MajVersion As Object = 2
         Dim MinVersion As Object = 1
         Dim Revision As Object = 6
-        Dim RevDate As Date = CDate("2/27/2024")
+        Dim RevDate As Date = #2/27/2024#
         Dim IssuedTo As Object = "Sample Engineering - Jane Doe"
-        Dim IssueDate As Date = CDate("4/1/2024")
+        Dim IssueDate As Date = #4/1/2024#
 
         'RevDate Custom Document Property
         If IsNothing(Ribbon.RevDate) Then
@@ -214,6 +216,10 @@ Partial Public Class EdgeStrip
         GetMaxSpcg_BotBars()
         GetMaxSpcg_TopBars()
         UpdateResultsTab()
+        Dim MyRibbon As BridgeToolsRibbon = Globals.Ribbons.Ribbon1
+        If MyRibbon.cboBridgeLths_Edge.Enabled = True Then
+            GetCapacityEnvelopes(BarLths)
+        End If
         XL.ScreenUpdating = True
 
     End Sub
