@@ -301,7 +301,11 @@ Partial Public Class EdgeStrip
                             DevLth = DevelopmentLth.DevLth(DevLthParams) / 12
                             BarExtLth = BarExtensionLth(dc, BarProps.Dia, SpanLth, BarLocation.Bottom) / 12
 
-                            BarLth = TCOs(1) - TCOs(0) + (DevLth * 2)
+                            If TCOs.Count > 1 Then
+                                BarLth = TCOs(1) - TCOs(0) + (DevLth * 2)
+                            Else
+                                BarLth = "N.A."
+                            End If
 
                             Key = "Bot_MS_E"
 
