@@ -188,9 +188,13 @@ Partial Public Class EdgeStrip
                             BarLthParams.BarNum = BarProp
                             BarLthParams.BarSpcg = BarSpacing
                             BarLd = DevelopmentLth.DevLth(BarLthParams) / 12
-                            ' TCOLths(0) needs at least one point; an empty list throws
-                            ' ArgumentOutOfRangeException.
-                            BarNumMS = TCOLths(0) + BarLd
+                            ' TCOLths(0) needs at least one point; with none, the development
+                            ' length governs.
+                            If TCOLths.Count > 0 Then
+                                BarNumMS = TCOLths(0) + BarLd
+                            Else
+                                BarNumMS = BarLd
+                            End If
 
                             Key = "Top_MS_E"
                         End If
@@ -313,7 +317,11 @@ Partial Public Class EdgeStrip
                             BarLthParams.BarSpcg = BarSpacing
                             BarLthParams.BarNum = BarProp
                             BarLd = DevelopmentLth.DevLth(BarLthParams) / 12
-                            BarNumMS = TCOLths(0) + BarLd
+                            If TCOLths.Count > 0 Then
+                                BarNumMS = TCOLths(0) + BarLd
+                            Else
+                                BarNumMS = BarLd
+                            End If
 
                             Key = "Top_MS_E"
                         End If
@@ -340,6 +348,7 @@ Partial Public Class EdgeStrip
                             ElseIf TCOLths.Count = 2 Then
                                 LthA = MuLth - TCOLths(1) + BarLd 'for longer bar
                             End If
+                            LthB = BarLd ' edge bar 2 is cutoff last
 
                             If LthA >= LthB Then
                                 BarNumMS = LthA
@@ -430,7 +439,11 @@ Partial Public Class EdgeStrip
                             BarLthParams.BarNum = BarProp
                             BarLthParams.BarSpcg = BarSpacing
                             BarLd = DevelopmentLth.DevLth(BarLthParams) / 12
-                            BarNumMS = TCOLths(0) + BarLd
+                            If TCOLths.Count > 0 Then
+                                BarNumMS = TCOLths(0) + BarLd
+                            Else
+                                BarNumMS = BarLd
+                            End If
                             Key = "Top_MS_E"
                         End If
                     End If
