@@ -23,6 +23,7 @@ Partial Public Class EdgeStrip
         Dim BarProps As BarPropertiesClass
         Dim LapLths As New LapLthsClass
         Dim AdjBarArea As Double
+        Dim AdjBarDia As Double
         Dim ldh As Double
         Dim Asb As Double
         Dim dis As Double
@@ -58,6 +59,7 @@ Partial Public Class EdgeStrip
             ' Area is read from the class, not from BarProps, so this read has to come before
             ' GetBarProps(LapBar) below.
             AdjBarArea = BarPropertiesClass.Area
+            AdjBarDia = BarPropertiesClass.Dia
             Bars = AdjBar & "," & LapBar
         End If
 
@@ -74,7 +76,7 @@ Partial Public Class EdgeStrip
 
         ' Depth is in inches, with 2.75 in top cover. For example, with SlabDepth 8 and Dia 0.625,
         ' dis = 8 - 2.75 - 0.3125 = 4.9375.
-        dis = SlabDepth - 2.75 - Max(BarPropertiesClass.Dia, BarPropertiesClass.Dia) / 2
+        dis = SlabDepth - 2.75 - Max(BarPropertiesClass.Dia, AdjBarDia) / 2
         ' The width goes in as inches, 1.5833 ft * 12 = 19.0 in, with fc 4 and fy 60.
         PhiMn = GetPhiMn(bw * 12, dis, Asb, 4, 60)
 
