@@ -43,7 +43,7 @@ Partial Public Class EdgeStrip
             HTop = RngCapacity(4, 3).value
             dTop = -RngCapacity(4, 5).value
             SegmentCapacity = New BarCapacitySegment
-            SegmentCapacity = GetSegmentCapacity_BotBars(RngCoordsX, RngMuMin, Start, [End], AsTop, HTop, dTop)
+            SegmentCapacity = GetSegmentCapacity_TopBars(RngCoordsX, RngMuMin, Start, [End], AsTop, HTop, dTop)
             CapacityEnvelope_End.Add(SegmentCapacity)
         End If
 
