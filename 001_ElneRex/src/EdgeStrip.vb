@@ -163,11 +163,12 @@ Partial Public Class EdgeStrip
             End If
             Vals = Tab.BarSizes.Range("BarSizes")
             ValsIntersect = XL.Intersect(Target, Vals)
-            ' This stays True when the edit does not touch BarSizes. In that case any change on
-            ' tabBarSizes re-enables the controls and shows the result sheets again.
+            ' When the edit does not touch BarSizes, the result of the last check, held by the
+            ' enabled state of cboBridgeLths_Edge, is kept.
             ValidBarLength = True
 
             If ValsIntersect Is Nothing Then
+                ValidBarLength = .cboBridgeLths_Edge.Enabled
             Else
                 ' Only empty cells and numbers outside 4 to 11 fail the check. Non-numeric text
                 ' such as "N.A." passes and keeps its formatting.
