@@ -168,6 +168,7 @@ Public Class ExcelHeaderAndFooter
         FileName = Path.Combine(Path.GetTempPath(), "EVTAZO Logo.bmp")
 
         ImageGif.Save(FileName)
+        ImageGif.Dispose()
 
         With WorkSheet
             'should be using a class for the users specified header information
@@ -342,7 +343,9 @@ Public Class ExcelHeaderAndFooter
         Dim NewPosition As PointF
 
         'Load the picture "MakerChecker" into my Image class using this image as a template.
-        Dim Image As Image = My.Resources.MakerCheckerHeader.Clone()
+        Dim Template As Bitmap = My.Resources.MakerCheckerHeader
+        Dim Image As Image = Template.Clone()
+        Template.Dispose()
         Dim Graphic As Graphics = Graphics.FromImage(Image)
 
         ' Apply antialiasing to reduce rough edges.
@@ -416,21 +419,25 @@ Public Class ExcelHeaderAndFooter
             'Maker name at right of maker header.  Color defined in color button.  Default is black.
             NewPosition = New PointF(240, 85)
             ' Each role uses one color for both its name and its date.
+            Brush.Dispose()
             Brush = New SolidBrush(MakerCheckerInfo.ColorMaker)
             Graphic.DrawString(.Maker, font, Brush, NewPosition)
 
             'Checker's name at right of checker header.  Color is defined in color buttons.  Default is Color.Black
             NewPosition = New PointF(240, 135)
+            Brush.Dispose()
             Brush = New SolidBrush(MakerCheckerInfo.ColorChecker)
             Graphic.DrawString(.Checker, font, Brush, NewPosition)
 
             'Backchekcker's name at right of backchecker header.  Color is defined in color buttons.  Default is Color.Black
             NewPosition = New PointF(240, 180)
+            Brush.Dispose()
             Brush = New SolidBrush(MakerCheckerInfo.ColorBackchecker)
             Graphic.DrawString(.Backchecker, font, Brush, NewPosition)
 
             'Maker Date.  Color defined in color buttons.
             NewPosition = New PointF(470, 85)
+            Brush.Dispose()
             Brush = New SolidBrush(MakerCheckerInfo.ColorMaker)
             ' Dates are blanked here again, so callers that skip blanking still get no date beside
             ' an empty name.
@@ -439,12 +446,14 @@ Public Class ExcelHeaderAndFooter
 
             'Checker Date.  Color defined in color buttons.
             NewPosition = New PointF(470, 135)
+            Brush.Dispose()
             Brush = New SolidBrush(MakerCheckerInfo.ColorChecker)
             If .Checker = "" Then DateChecked = "" Else DateChecked = .DateChecked
             Graphic.DrawString(DateChecked, font, Brush, NewPosition)
 
             'Backchecker Date.  Color defined in color buttons.
             NewPosition = New PointF(470, 180)
+            Brush.Dispose()
             Brush = New SolidBrush(MakerCheckerInfo.ColorBackchecker)
             If .Backchecker = "" Then DateBackchecked = "" Else DateBackchecked = .DateBackchecked
             Graphic.DrawString(DateBackchecked, font, Brush, NewPosition)
@@ -454,6 +463,8 @@ Public Class ExcelHeaderAndFooter
 
         Graphic.Dispose()
         Graphic = Nothing
+        Brush.Dispose()
+        font.Dispose()
 
         ' The caller owns the returned image.
         Return Image
