@@ -157,7 +157,7 @@ ShowAddEditBeamLine:
             If NewName <> OldName Then
                 With Tab.Input_BeamLine
                     For i = CurrentSpanBeamLine_FirstRow To LastBeamLineRow
-                        If .Cells(i, ID_Col).[value] = bl_name Then
+                        If bl_name <> "" AndAlso .Cells(i, ID_Col).[value] = bl_name Then
                             IDExists = True
                             Exit For
                         End If
@@ -186,7 +186,8 @@ ShowAddEditBeamLine:
                     ErrMssg = "The PGL Offset distance is not valid."
                     GoTo InputError
                 End If
-            ElseIf HasAuxPGL = True Then
+            End If
+            If HasAuxPGL = True Then
                 If Not IsNumeric(bl_AuxPGL_Offset) Or bl_AuxPGL_Offset = "" Then
                     ErrMssg = "The Auxiliary Offset Distance is not valid."
                     GoTo InputError
