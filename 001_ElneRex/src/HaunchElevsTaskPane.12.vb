@@ -30,11 +30,12 @@ Partial Public Class HaunchElevsTaskPane
 
         'Prepare for edits.
         With XL
-            ' Both settings are switched back on only at the end of this sub. Any new exit path
-            ' added between here and there must also restore them.
+            ' Both settings are switched back on in the Finally block at the end of this sub, on
+            ' every exit path.
             .ScreenUpdating = False
             .EnableEvents = False
         End With
+        Try
 
         'Get persistent, static inputs.
         Dim BeamLen As Object
@@ -188,8 +189,8 @@ Partial Public Class HaunchElevsTaskPane
             Dim TopFlangeWidth_ColNum As Integer = .Range("AnchorCell").Offset(0, 3).Column
             Dim FirstRow As Integer = .Range("AnchorCell").Row
             Dim LastRow As Integer = FirstRow + NumLines - 1
-            ' The search covers NumLines rows starting at the heading row, in the column three to
-            ' the right of AnchorCell.
+            ' The search covers the NumLines rows from the first line row (AnchorCell's row), in the
+            ' column three to the right of AnchorCell.
             Dim BeamLineRow As Integer = .Range(.Cells(FirstRow, TopFlangeWidth_ColNum), .Cells(LastRow, TopFlangeWidth_ColNum)).Find(BeamID, , , , , XlSearchDirection.xlNext).Row
             ' Replaces the BeamElev value read above. The bearing elevations already used the
             ' earlier value; the row loop below uses this one.
@@ -407,11 +408,13 @@ Partial Public Class HaunchElevsTaskPane
         SetNumDecimals()
         UpdateChart()
 
+        Finally
         'Reset modes back to defaults.
         With XL
             .ScreenUpdating = True
             .EnableEvents = True
         End With
+        End Try
 
     End Sub
 
