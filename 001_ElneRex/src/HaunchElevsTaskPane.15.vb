@@ -143,7 +143,7 @@ Partial Public Class HaunchElevsTaskPane
 
         '   Input does not already exist.  Add to combobox and select it, which will display it's Inputs.
         cboSectionID.Items.Add(ValChk)
-        cboSectionID.SelectedText = ValChk
+        cboSectionID.SelectedItem = ValChk
 
         Wb = XL.ActiveWorkbook
 
