@@ -45,7 +45,7 @@ Partial Public Class HaunchElevsTaskPane
         Dim MajorVer As Object = 3
         Dim MinorVer As Object = 0
         Dim Rev As Object = 0
-        Dim RevDate As Date = CDate("03/19/24")
+        Dim RevDate As Date = New Date(2024, 3, 19)
 
         If IsNothing(CustomProps.MajorVersion) Then
             DocProps.Add("Major Version", False, MsoDocProperties.msoPropertyTypeNumber, MajorVer)
