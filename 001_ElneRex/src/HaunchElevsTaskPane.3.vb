@@ -35,6 +35,7 @@ Partial Public Class HaunchElevsTaskPane
         ' here must reach the restore at the end.
         XL.ScreenUpdating = False
         XL.EnableEvents = False
+        Try
 
         SpnNo = CSng(SpnNo)
         SpnText = cboSpanNum_HaunchTab.Text
@@ -142,8 +143,10 @@ Partial Public Class HaunchElevsTaskPane
             End With
         End If
 
-        XL.ScreenUpdating = True
-        XL.EnableEvents = True
+        Finally
+            XL.ScreenUpdating = True
+            XL.EnableEvents = True
+        End Try
 
     End Sub
 
