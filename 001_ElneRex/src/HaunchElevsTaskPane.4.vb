@@ -44,6 +44,7 @@ Partial Public Class HaunchElevsTaskPane
         ' Events stay off while this handler writes cells, so its own writes do not fire it again.
         XL.ScreenUpdating = False
         XL.EnableEvents = False
+        Try
 
         'Determine the last row of the Study Area Table Elevations
         Dim LastRow As Integer = Wrksht.Cells(Wrksht.Rows.Count, AnchorCell.Column).End(XlDirection.xlUp).Row
@@ -235,6 +236,8 @@ Partial Public Class HaunchElevsTaskPane
                                     HighlightRange(Wrksht, Rng_Loop.Address, HighlightEnumGrey.UserInput)
                                 ElseIf Not IsNumeric(Rng_Loop.Value) Then
                                     HighlightRange(Wrksht, Rng_Loop.Address, HighlightEnumGrey.CellError)
+                                Else
+                                    HighlightRange(Wrksht, Rng_Loop.Address, HighlightEnumGrey.UserInput)
                                 End If
                             End If
                         Else
@@ -255,6 +258,10 @@ Partial Public Class HaunchElevsTaskPane
             XL.EnableEvents = True
 
         End If
+        Finally
+            XL.ScreenUpdating = True
+            XL.EnableEvents = True
+        End Try
 
     End Sub
 
