@@ -350,6 +350,7 @@ GetFormInfo:
         DlgAns = frm.ShowDialog
 
         If DlgAns = DialogResult.Cancel Then
+            frm.Dispose()
             Exit Sub
         Else
             With frm
@@ -385,6 +386,8 @@ GetFormInfo:
             StrMsg = vbNullString
             GoTo GetFormInfo
         End If
+
+        frm.Dispose()
 
         Select Case BmType
             ' Types A to D get 4.5; every other type, including a blank one, gets 5.
