@@ -115,12 +115,13 @@ Partial Public Class HaunchElevsTaskPane
         If SpanNum <= NumSpans Then
             PrevNumRows = wsStirrups.Cells(2, SpanNum).Value
             FirstRow = 3
-            LastRow = FirstRow + PrevNumRows - 1
-            ' This only clears rows past the new count and never adds rows. For example, 12
-            ' previous rows with NumDivs 8 keep rows 3 to 11 and clear rows 12 to 14.
+            LastRow = FirstRow + Max(CDbl(PrevNumRows), CDbl(NumDivs) + 1) - 1
+            ' This clears rows past the new count and fills rows added beyond the old count. For
+            ' example, 12 previous rows with NumDivs 8 keep rows 3 to 11 and clear rows 12 to 14.
             For j = FirstRow To LastRow
                 DivCount = DivCount + 1
                 If DivCount > NumDivs + 1 Then wsStirrups.Cells(j, SpanNum).value = ""
+                If DivCount > PrevNumRows And DivCount <= NumDivs + 1 Then wsStirrups.Cells(j, SpanNum).value = StirrupExt
             Next
             wsStirrups.Cells(2, SpanNum).value = NumDivs + 1
         Else
