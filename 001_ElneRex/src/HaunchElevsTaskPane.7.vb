@@ -238,7 +238,10 @@ Partial Public Class HaunchElevsTaskPane
 Start:
         response = frmSpan.ShowDialog()
 
-        If response = DialogResult.Cancel Then Exit Sub
+        If response = DialogResult.Cancel Then
+            frmSpan.Dispose()
+            Exit Sub
+        End If
 
         With frmSpan
 
@@ -279,6 +282,7 @@ Start:
 
         ' The span table and elevation tables are written only after every check passes. Cancel
         ' leaves the sheet unchanged.
+        frmSpan.Dispose()
         UpdateSpans(SpanNum, BSize, StartSta, NumDivisions, BeamSpacing, Sk, SpanType, DiaphType, BType, SlabDepth)
         PopulateElevLinesTable()
 
