@@ -60,6 +60,14 @@ Partial Public Class HaunchElevsTaskPane
                     ' as text like the other entries.
                     PGLOffset = "0.0000"
                 End If
+                BeamCalcs = .chkAuxPGL.Checked
+                If BeamCalcs Then
+                    AuxOffset = .txtAuxOffset.Text
+                    AuxElevDiff = .txtAuxElevDiff.Text
+                Else
+                    AuxOffset = Nothing
+                    AuxElevDiff = Nothing
+                End If
             End With
 
             Dim rng = Tab.Input_BeamLine.Range("AnchorCell")
@@ -78,7 +86,7 @@ Partial Public Class HaunchElevsTaskPane
             '- check if BeamLine is already entered
             With Tab.Input_BeamLine
                 For I = BeamFirstRow To BeamLastRow
-                    If .Cells(I, BeamIdCol).value = BeamLineName Then
+                    If BeamLineName <> "" AndAlso .Cells(I, BeamIdCol).value = BeamLineName Then
                         CheckBS = True
                         Exit For
                     End If
@@ -97,10 +105,8 @@ Partial Public Class HaunchElevsTaskPane
                 ErrMsg = "The Cross Slope is not valid."
             ElseIf Not IsNumeric(ElevAdj) Or ElevAdj = "" Then
                 ErrMsg = "The Elevation Adjustment value is not valid."
-            ElseIf PGLL.Location = clsPGLLocation.LocationType.Offset Then
-                If Not IsNumeric(PGLOffset) Or PGLOffset = "" Then
-                    ErrMsg = "The PGL Offset distance is not valid."
-                End If
+            ElseIf PGLL.Location = clsPGLLocation.LocationType.Offset AndAlso (Not IsNumeric(PGLOffset) Or PGLOffset = "") Then
+                ErrMsg = "The PGL Offset distance is not valid."
             ElseIf BeamCalcs Then
                 If Not IsNumeric(AuxOffset) Or AuxOffset = "" Then
                     ErrMsg = "The Auxiliary Offset Distance is not valid."
