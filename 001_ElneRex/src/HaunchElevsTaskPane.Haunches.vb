@@ -62,7 +62,6 @@ Partial Public Class HaunchElevsTaskPane
             If IsNothing(val) Then Exit Do
             row += 1
             count += 1
-            If count > 100 Then Stop
         Loop
 
         Return count
@@ -102,17 +101,13 @@ Partial Public Class HaunchElevsTaskPane
                 VertCurves.Item(0).GradeOut = VpiDiff
             End If
 
-            ' Only interior VPIs get a curve. Each curve is taken to run from the previous VPI to
-            ' the next one, so the first and last rows only supply end points and grades.
+            ' Only interior VPIs get a curve. Each curve is centred on its VPI and spans its curve
+            ' length, so the first and last rows only supply end points and grades.
             For i As Integer = 1 To NumVertCurves - 2
 
                 'Assign beginning and ending curve stations
-                .Item(i).VPCsta = StaToDbl(.Item(i - 1).VPIsta)
-                .Item(i).VPTsta = StaToDbl(.Item(i + 1).VPIsta)
-
-                'Assign beginning and ending curve elevations
-                .Item(i).VPCelv = .Item(i - 1).VPIelv
-                .Item(i).VPTelv = .Item(i + 1).VPIelv
+                .Item(i).VPCsta = StaToDbl(.Item(i).VPIsta) - .Item(i).CrvLth / 2
+                .Item(i).VPTsta = StaToDbl(.Item(i).VPIsta) + .Item(i).CrvLth / 2
 
                 'incoming grade
                 VpiAhead = .Item(i).VPIelv - .Item(i - 1).VPIelv
@@ -127,6 +122,10 @@ Partial Public Class HaunchElevsTaskPane
                 'Assign grades
                 .Item(i).GradeIn = GradeIn
                 .Item(i).GradeOut = GradeOut
+
+                'Assign beginning and ending curve elevations
+                .Item(i).VPCelv = .Item(i).VPIelv - GradeIn * .Item(i).CrvLth / 2
+                .Item(i).VPTelv = .Item(i).VPIelv + GradeOut * .Item(i).CrvLth / 2
             Next
         End With
 
