@@ -215,7 +215,8 @@ Partial Public Class InteriorStrip
             DiaMax = 0.0#
             For k = 1 To Fatigue.Bars.Count
                 Bar = Fatigue.Bars.Item(k - 1)
-                BarDia = BarPropertiesClass.Dia
+                BarProps = GetBarProps(Bar)
+                BarDia = BarProps.Dia
                 If BarDia > DiaMax Then DiaMax = BarDia
             Next
 
