@@ -79,7 +79,7 @@ Partial Public Class InteriorStrip
             ' to its own output tables.
             If strengthOrService = 1 Then Cracked = True
             If strengthOrService = 2 Then Cracked = False
-            span1 = span1 / 12 'Terms in feet, so we convert to inches
+            If strengthOrService = 1 Then span1 = span1 / 12 'Terms in feet, so we convert to inches
             For ESorMS As Integer = 1 To 2
 
                 If ESorMS = 1 Then
@@ -137,6 +137,7 @@ Partial Public Class InteriorStrip
                         Itrans = Itrans + Ast * Ytrans ^ 2
                         Itrans = Itrans * (BridgeWidth / bw)
                         s = Itrans * y / Y1
+                        Ast = SectionTables(col, 1).value / bw
                     End If
 
                     'Find location of neutral axes and icr
