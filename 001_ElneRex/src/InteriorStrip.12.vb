@@ -267,7 +267,8 @@ Partial Public Class InteriorStrip
             For y = 1 To BC.Bars.Count
                 Bar = BC.Bars(y - 1)
                 If IsNumeric(Bar) Then
-                    thick = BarPropertiesClass.Dia
+                    BarFoo = GetBarProps(Bar)
+                    thick = BarFoo.Dia
                     If thick > MaxBar Then MaxBar = thick
                 End If
             Next
