@@ -340,32 +340,34 @@ Partial Public Class InteriorStrip
                         LapLths_EndSpan_List.Add("Top_ES_C", BarLth)
                         TheoCutOffs.Add("Top_ES_C", TCO_List)
 
-                        If xCoord <= 110 Then
+                        ' As for Lap_ES_B, bridges of 120 ft and longer get no Lap_ES_C.
+                        If BridgeLth <= 110 Then
                             TopBar_PierBar = TopBarsP_List.Item(2)
                             LapBar = TopBarsM_List.Item(2)
                             TopBar_AdjBar = TopBarsM_List.Item(1)
-                        ElseIf xCoord >= 120 Then
-                            TopBar_PierBar = TopBarsP_List.Item(2)
-                            LapBar = "N.A."
-                            TopBar_AdjBar = "N.A."
-                        End If
 
-                        DevLthInput.BarNum = LapBar
-                        DevLthInput.BarSpcg = shadow
-                        LapLthIn = DevelopmentLth.DevLth(DevLthInput) / 12
-                        xDist = xCoord - BarLth + LapLthIn
-                        With DevLthInput
-                            .PierBar = TopBar_PierBar
-                            .AdjBar = TopBar_AdjBar
-                            .LapBar = LapBar
-                            .BarSpcg = shadow
-                            .xDist = xDist
-                            .xCoords = xCoordsRng
-                            .Mu = MuRng
-                            .Lap = Lap_ES_C
-                        End With
-                        Lap_ES_C = DevelopmentLth.GetLapLth(DevLthInput)
-                        If Not IsNothing(LapLths) Then LapLths.Add("Lap_ES_C", Lap_ES_C(1, LapLthEnum.LapLth).value)
+                            DevLthInput.BarNum = LapBar
+                            DevLthInput.BarSpcg = shadow
+                            LapLthIn = DevelopmentLth.DevLth(DevLthInput) / 12
+                            xDist = xCoord - BarLth + LapLthIn
+                            With DevLthInput
+                                .PierBar = TopBar_PierBar
+                                .AdjBar = TopBar_AdjBar
+                                .LapBar = LapBar
+                                .BarSpcg = shadow
+                                .xDist = xDist
+                                .xCoords = xCoordsRng
+                                .Mu = MuRng
+                                .Lap = Lap_ES_C
+                            End With
+                            Lap_ES_C = DevelopmentLth.GetLapLth(DevLthInput)
+                            If Not IsNothing(LapLths) Then LapLths.Add("Lap_ES_C", Lap_ES_C(1, LapLthEnum.LapLth).value)
+                        ElseIf BridgeLth >= 120 Then
+                            For k = 1 To 10
+                                Lap_ES_C.Item(1, k).value = "-"
+                            Next
+                            LapLths.Add("Lap_ES_C", "N.A.")
+                        End If
 
                     ElseIf j = 2 Then
 
