@@ -185,7 +185,7 @@ Partial Public Class InteriorStrip
         wl_DL = 7.1
         w_Barr = (ConstantA + wl_DL) * 0.15
         w_FWS = 0.02 * RdwyWidth
-        w_DL = w_Barr + w_DL
+        w_DL = w_Barr + w_FWS
 
         '2. find Ig
         Ig = ((1 / 12) * BridgeWidth * 12) * (SlabDepth - WearSurface) ^ 3
@@ -206,7 +206,8 @@ Partial Public Class InteriorStrip
             For j = 1 To CamberPointClass.BarSize.Count
                 Dim xEntry = CamberPointClass.BarSize(j - 1)
 
-                MaxDiameter = BarPropertiesClass.Dia
+                BarProps = GetBarProps(xEntry)
+                MaxDiameter = BarProps.Dia
                 If MaxDiameter > BarSizeList Then
                     BarSizeList = MaxDiameter
                 End If
@@ -352,6 +353,7 @@ Partial Public Class InteriorStrip
 
             CamberPointClass = CamberPoints.Values(i - 1)
 
+            BarListText = Nothing
             For j = 1 To CamberPointClass.BarSize.Count
                 If j = 1 Then
                     BarListText = CamberPointClass.BarSize(j - 1)
