@@ -230,7 +230,8 @@ Partial Public Class InteriorStrip
 
                 BarSize = CamberInfo_i.BarSize(BarSizeCol - 1)
 
-                BarDia = BarPropertiesClass.Dia
+                BarProps = GetBarProps(BarSize)
+                BarDia = BarProps.Dia
                 ' Keeps the largest bar diameter found at the point.
                 If (dist < BarDia) Then dist = BarDia
             Next
@@ -364,8 +365,9 @@ Partial Public Class InteriorStrip
         End With
 
 
-        For r As Integer = 1 To 5
+        For r As Integer = 1 To 6
             CamberInfoObj = CamberInfo.Values(r - 1)
+            cell_value = ""
 
             For BarSizeCol = 1 To CamberInfoObj.BarSize.Count
                 ' Bar sizes are joined into one comma-separated cell.
