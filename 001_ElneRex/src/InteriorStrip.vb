@@ -63,8 +63,9 @@ Partial Public Class InteriorStrip
         Dim blnResult As Boolean
         Dim objDocProp As New GetCustomDocumentProperties           'Get custom document properties
         With Globals.Ribbons.Ribbon1
-            ' These early exits leave the ribbon group's visibility unchanged for workbooks from
-            ' another source.
+            ' The ribbon group is hidden first, so these early exits leave it hidden for workbooks
+            ' from another source.
+            .grpSlabStds_Interior.Visible = False
             If IsNothing(objDocProp.Source) Then Exit Sub
             If objDocProp.Source <> "EVTAZO_BridgeTools" Then Exit Sub
             If IsNothing(objDocProp.WorkbookID) Then Exit Sub
@@ -75,9 +76,9 @@ Partial Public Class InteriorStrip
             Dim MajorV As Object = 2
             Dim MinorV As Object = 1
             Dim Revision As Object = 6
-            Dim RevDate As Date = "2/27/2024"
+            Dim RevDate As Date = #2/27/2024#
             Dim IssuedTo As Object = "Pelratec Consultants - Pat Sample"
-            Dim IssueDate As Date = "4/1/2024"
+            Dim IssueDate As Date = #4/1/2024#
 
             'Write file properties
             If IsNothing(objDocProp.MajorVersion) Then
@@ -203,6 +204,7 @@ Partial Public Class InteriorStrip
             ' True means every cell in BarSizes holds a valid size. Any out-of-range or empty cell
             ' sets it False, which locks the ribbon and hides the result sheets.
             Dim blnBarSizeError As Boolean = True
+            If RngBar Is Nothing Then blnBarSizeError = .cboBridgeLths_Interior.Enabled
             If RngBar IsNot Nothing Then
                 ' Every cell in the range is rechecked, not only the edited ones, so the lock
                 ' stays on until all sizes are valid.
