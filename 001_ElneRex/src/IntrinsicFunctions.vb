@@ -311,7 +311,7 @@ Friend Class IntrinsicFunctions
 
         If fs > 36 Then
             fs = Format(fs, "0.0")
-            MaxSpacing = "fs = " & fs
+            Throw New ArgumentOutOfRangeException("Moment", "fs = " & fs)
         Else
             MaxSpacing = s
         End If
