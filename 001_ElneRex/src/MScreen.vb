@@ -11,10 +11,10 @@ Enum SystemMetricsConstants
 End Enum
 Private Const SM_CXSCREEN = 0
 Private Const SM_CYSCREEN = 1
-Private Declare Function GetSystemMetrics Lib "user32" Alias "GetSystemMetrics" (ByVal nIndex As Long) As Long
-Private Declare Function GetDC Lib "user32" Alias "GetDC" (ByVal hWnd As Long) As Long
-Private Declare Function GetDeviceCaps Lib "gdi32" Alias "GetDeviceCaps" (ByVal hDC As Long, ByVal nIndex As Long) As Long
-Private Declare Function ReleaseDC Lib "user32" Alias "ReleaseDC" (ByVal hWnd As Long, ByVal hDC As Long) As Long
+Private Declare Function GetSystemMetrics Lib "user32" Alias "GetSystemMetrics" (ByVal nIndex As Integer) As Integer
+Private Declare Function GetDC Lib "user32" Alias "GetDC" (ByVal hWnd As IntPtr) As IntPtr
+Private Declare Function GetDeviceCaps Lib "gdi32" Alias "GetDeviceCaps" (ByVal hDC As IntPtr, ByVal nIndex As Integer) As Integer
+Private Declare Function ReleaseDC Lib "user32" Alias "ReleaseDC" (ByVal hWnd As IntPtr, ByVal hDC As IntPtr) As Integer
 Private Const LOGPIXELSX = 88
 Private Const POINTS_PER_INCH As Long = 72
 
@@ -46,20 +46,20 @@ Function PointsPerPixel() As Double
     ' --   to get the size in pixels.
     ' -- Note: Screen twips are a constant 15, regardless of screen resolution. Since
     ' --   1440 twips is an inch, 1440/15 = 96 pixels per inch.
-    Dim hWnd As Long
+    Dim hWnd As IntPtr
     Dim lngPixelsPerInch As Long
     Dim sngPointsPerPixel As Double
 
     ' Handle 0 returns the device context for the whole screen, so the result is the display's
     ' logical resolution rather than any one window's.
-    hWnd = GetDC(0)
+    hWnd = GetDC(IntPtr.Zero)
     lngPixelsPerInch = GetDeviceCaps(hWnd, LOGPIXELSX)
     ' At 96 pixels per inch this gives 72 / 96 = 0.75 points per pixel, and at 120 it gives
     ' 0.6.
     sngPointsPerPixel = POINTS_PER_INCH / lngPixelsPerInch
     ' Every GetDC must be paired with ReleaseDC using the same window handle. The reading
     ' above must come before this release.
-    ReleaseDC(0, hWnd)
+    ReleaseDC(IntPtr.Zero, hWnd)
 
     PointsPerPixel = sngPointsPerPixel
 End Function
