@@ -79,7 +79,7 @@ Sub SetIcon(ByVal hWnd As Long, ByVal sIcon As String)
 
     ' Index 0 takes the first icon in the file.
     hIcon = ExtractIcon(0, sIcon, 0)
-    Call SendMessage(hWnd, WM_SETICON, -1, hIcon)
+    Call SendMessage(hWnd, WM_SETICON, 1, hIcon)
     ' wParam 0 selects the small icon shown in the title bar.
     Call SendMessage(hWnd, WM_SETICON, 0, hIcon)
 End Sub
