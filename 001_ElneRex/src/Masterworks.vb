@@ -93,7 +93,7 @@ Public Class Masterworks
                 Dim MasterWorksSheet = CType(ActiveWorkbook.Sheets(1), Worksheet)
                 If MasterWorksSheet.CustomProperties.Count = 0 Then
                     MasterWorksSheet.CustomProperties.Add(Name:="WorkSheetID", Value:="MasterSheet")
-                    MasterWorksSheet.CustomProperties("WorkSheetID").Value = "Test"
+                    MasterWorksSheet.CustomProperties("WorkSheetID").Value = "MasterSheet"
                 End If
             End If
             If MasterSheetBol = True Then
@@ -131,7 +131,11 @@ Public Class Masterworks
         Dim BrdgLineTitle As String = "ESTIMATED PROJECT QUANTITIES AND REFERENCE NOTES"
 
         With Ribbon
-            If IsNumeric(EstdQntsSheet.Range("C3").Value) Then Exit Sub
+            If IsNumeric(EstdQntsSheet.Range("C3").Value) Then
+                .btnAddQuantitiesSheets.Enabled = False
+                .btnUpdateQuantitiesTitle.Enabled = False
+                Exit Sub
+            End If
 
             If EstdQntsSheet.Range("C3").Value = BrdgLineTitle Then MasterSheetBol = True
             If ActiveWorkbook.Sheets.Count = 1 Then
@@ -208,13 +212,15 @@ Public Class Masterworks
             ' run only the two sheets are built.
             If AltQntsSht = True Then
                 Dim SName As String
+                Dim AltNames As New List(Of String)
                 For Each ws In ActiveWorkbook.Sheets
                     ' InStr = 1 means the name starts with "Alternate".
                     If InStr(ws.Name, "Alternate") = 1 Then
                         SName = ws.Range("J3").value
                         ' The entry shows the sheet name plus its J3 label with " :" removed.
-                        SName = SName.Replace(" :", "")
+                        SName = Replace(SName, " :", "")
                         ExistingAltSheets.Items.Add(ws.Name & " - " & SName)
+                        AltNames.Add(ws.Name)
                     End If
                 Next
 
@@ -252,10 +258,9 @@ Public Class Masterworks
                     If AddNewSheet.Checked = True Then
                         AddAltWrkSht(ActiveWorkbook, wbopen)
                     ElseIf ReplaceExisting.Checked = True Then
-                        ' The target sheet name is rebuilt from the list position. For example,
-                        ' the second entry becomes "Alternate 2". This matches only when the
-                        ' alternate sheets are numbered 1 to N in sheet order.
-                        Dim AltTab As String = "Alternate " & ExistingAltSheets.SelectedIndex + 1
+                        ' The target sheet name is taken from the sheet names collected in list
+                        ' order, so it matches the selected entry.
+                        Dim AltTab As String = AltNames(ExistingAltSheets.SelectedIndex)
                         ReplaceAltWrkSht(ActiveWorkbook, wbopen, AltTab)
                     End If
                 End If
@@ -303,7 +308,10 @@ Public Class Masterworks
 
         SheetCount = AltSheets.Count
         ' Example: with "Alternate 1" and "Alternate 2" present, the new sheet is "Alternate 3".
-        ' This assumes the numbering has no gaps; otherwise the name can already exist.
+        ' The number is raised until the name is not already taken.
+        Do While AltSheets.Contains("Alternate " & SheetCount + 1)
+            SheetCount += 1
+        Loop
         AltWrkShtName = "Alternate " & SheetCount + 1
 
         AltWrkSht = AltWrkbook.Sheets(1)
@@ -483,8 +491,7 @@ Public Class Masterworks
             End With
         End With
         ' Alternates are appended only after the main table is written, because AppendAltEstQnts
-        ' finds the table end by scanning column A from row 9. That scan assumes the main table
-        ' already reaches row 8, which takes at least six items.
+        ' finds the table end by scanning column A from row 3, the first item row.
         For Each Sht In ActiveWorkbook.Sheets
             If InStr(Sht.Name, "Alternate") = 1 Then
                 AppendAltEstQnts(ActiveWorkbook, Sht)
@@ -733,11 +740,13 @@ Public Class Masterworks
                     ' Example: lines "P1", " ", "P2", " " build " P1 " + LF LF + "P2 " + LF LF.
                     ' LTrim drops the leading space. Reversing and replacing with Count:=2 removes
                     ' the last two line feeds in the text, giving "P1 " + LF LF + "P2 ". If the
-                    ' note has no trailing blank line, the last interior break is removed instead.
+                    ' note has no trailing blank line, nothing is removed.
                     Note = LTrim(Note)
-                    Note = StrReverse(Note)
-                    Note = Replace(Note, vbLf, "", Count:=2)
-                    Note = StrReverse(Note)
+                    If Right(Note, 2) = vbLf & vbLf Then
+                        Note = StrReverse(Note)
+                        Note = Replace(Note, vbLf, "", Count:=2)
+                        Note = StrReverse(Note)
+                    End If
                     Note = Name1 + vbLf & Note & vbLf
 
                 End If
@@ -860,7 +869,7 @@ Public Class Masterworks
             If isht.Name = "Estimated Quantities" Then EstQntsSht = isht : Exit For
         Next
 
-        FirstAbv = 9
+        FirstAbv = 3
         'First row to input data into.
         LrowAbv = FirstAbv
         ' An earlier alternate's merged header has text in column A, so this scan passes through
@@ -967,7 +976,7 @@ Public Class Masterworks
         MajVer = 2
         MinVer = 0
         RevNum = 1 'Replaced with current revision #
-        RevDate = CDate("6/20/2023") 'replace with current date revision #
+        RevDate = #6/20/2023# 'replace with current date revision #
 
         'Updates the value of the of All version information on the title block sheet
         With GetCustomDocumentProperties

@@ -55,11 +55,11 @@ Public Class MasterworksPileBentsTests
         Assert.Null(eq.Range("A10").Value)
         Assert.False(host.App.ActiveWindow.DisplayGridlines)
 
-        ' Notes: name, then the lines run together, a blank-line paragraph break kept except the last
-        ' one in the note; a one-character note prints as "- -".
+        ' Notes: name, then the lines run together, a blank-line paragraph break kept except a trailing
+        ' one; a one-character note prints as "- -".
         Dim rn As Excel.Worksheet = wb.Worksheets("Reference Notes")
         Assert.Equal(New Object() {2.0, "2403-0100010", "STRUCTURAL CONCRETE (BRIDGE)" & vbLf & "Includes the deck, barrier rails, pier caps and abutments." & vbLf}, Row(rn, 4, 3))
-        Assert.Equal("EXCAVATION, CLASS 20" & vbLf & "Excavation for the abutment footings and wing walls. Paid by the cubic yard of material removed." & vbLf, rn.Range("C3").Value)
+        Assert.Equal("EXCAVATION, CLASS 20" & vbLf & "Excavation for the abutment footings and wing walls. " & vbLf & vbLf & "Paid by the cubic yard of material removed." & vbLf, rn.Range("C3").Value)
         Assert.Equal("PILES, STEEL, HP 10X42" & vbLf & "- -", rn.Range("C7").Value)
         Assert.Equal(7.0, rn.Range("A9").Value)
         Assert.Null(rn.Range("A10").Value)
