@@ -79,8 +79,8 @@ Public Class PileBentReactions
         End With
     End Sub
     ''' <summary>
-    ''' Only toggles visibility. The combos keep whatever was loaded for the last opened pile bent
-    ''' workbook.
+    ''' Toggles visibility. The combos are reloaded from the Results cells of the activated pile
+    ''' bent workbook.
     ''' </summary>
     Private Sub WorkbookActivate(ByVal ActiveWorkbook As Excel.Workbook)
         Dim IsPileBentWb As Boolean
@@ -89,6 +89,13 @@ Public Class PileBentReactions
             If Props.WorkbookID = "Pile Bents" Then IsPileBentWb = True
             If IsPileBentWb = True Then
                 .grpSlabStds_PileBents.Visible = True
+                For Each res As Excel.Worksheet In ActiveWorkbook.Sheets
+                    If res.CodeName = "Results" Then
+                        .cboUpdate_RdwyWidth.Text = res.Range("RdwyWidth").Value
+                        .cboUpdate_CapType.Text = res.Range("CapType").Value
+                        Exit For
+                    End If
+                Next
             Else
                 .grpSlabStds_PileBents.Visible = False
             End If
@@ -105,8 +112,8 @@ Public Class PileBentReactions
 
         With Globals.Ribbons.Ribbon1
             r = .cboUpdate_CapType.Text
-            ' Text other than the listed choices leaves CapType or RdwyWidth Empty, and that empty
-            ' value is what gets written to the sheet.
+            ' Text other than the listed choices leaves CapType or RdwyWidth Empty, and then nothing
+            ' is written to the sheet or recomputed.
             Select Case r
                 Case "Monolithic" : CapType = "Monolithic"
                 Case "Non-Monolithic" : CapType = "Non-Monolithic"
@@ -118,6 +125,7 @@ Public Class PileBentReactions
                 Case "40" : RdwyWidth = 40
                 Case "44" : RdwyWidth = 44
             End Select
+            If CapType Is Nothing OrElse RdwyWidth Is Nothing Then Exit Sub
 
             For Each ws As Excel.Worksheet In wb.Sheets
                 Select Case ws.CodeName
@@ -728,9 +736,6 @@ Public Class PileBentReactions
             vBars = vBars * 5.0625
             vPileSize = "Anchor_" & vPileSize
             Anchor = Results.Range(vPileSize)
-            ' vData is read once per pile size and is not reset between skews, so encasement added
-            ' for one skew carries into the next.
-            vData = Anchor.Offset(0, 9).Resize(9, 1).Value2
             rng_vData = fctr_loads.Range(vPileSize).Offset(3, 0)
             Dim SpcgLth, ClearLth
             Dim Bool As Boolean = False
@@ -760,6 +765,9 @@ Public Class PileBentReactions
                 ' Item is 1-based, so columns 3, 6, 9 and 12 are the pile count columns of the
                 ' four skew blocks.
                 vNumPiles = Anchor(1, LoadCase * 3).Resize(9, 1).Value2
+                ' vData is read again for each skew, so encasement added for one skew does not carry
+                ' into the next.
+                vData = Anchor.Offset(0, 9).Resize(9, 1).Value2
 
                 For i As Integer = 1 To 9
                     If vNumPiles(i, 1) < MinNumPiles Then
