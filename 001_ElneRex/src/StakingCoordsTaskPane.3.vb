@@ -216,7 +216,6 @@ Partial Public Class StakingCoordsTaskPane
         XL.ActiveSheet.PageSetup.PrintArea = printArea.Address(ReferenceStyle:=XlReferenceStyle.xlA1)
         On Error Resume Next
         Dim result As DialogResult = XL.Dialogs(XlBuiltInDialog.xlDialogPrint).Show()
-        XL.Dialogs(XlBuiltInDialog.xlDialogPrint).Show(XlBuiltInDialog.xlDialogOpen)
         ' The print area is reset so later prints of the sheet are not limited to this range.
         XL.ActiveSheet.PageSetup.PrintArea = ""
         With printArea.Interior
