@@ -353,7 +353,7 @@ Partial Public Class StakingCoordsTaskPane
             If CrvPT_Class_PrevPI.Radius = 0 Then
                 ' The dashes of straight-segment rows are centred, from the deflection column
                 ' onward.
-                IntrinsicFunctions.GetRange(AlignmentReportRng(i, 5), 1, 11).HorizontalAlignment = XlConst.xlCenter
+                IntrinsicFunctions.GetRange(AlignmentReportRng(i, 5), 1, 12).HorizontalAlignment = XlConst.xlCenter
             End If
         Next
 
