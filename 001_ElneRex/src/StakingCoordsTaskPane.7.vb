@@ -327,21 +327,21 @@ Partial Public Class StakingCoordsTaskPane
 
     Private Sub mnuItem_Copy_Click(sender As Object, e As EventArgs) Handles mnuItem_Copy.Click
         Dim Rng As Excel.Range
-        Rng = XL.Selection
         ' TypeName returns "Range" only when cells are selected, so shapes and charts are ignored.
         Dim RngType
-        RngType = TypeName(Rng)
+        RngType = TypeName(XL.Selection)
         If RngType <> "Range" Then Exit Sub
+        Rng = XL.Selection
         ' Copies to the clipboard the same way Excel's own Copy command does.
         Rng.Copy()
     End Sub
 
     Private Sub mnuItem_ClearContents_Click(sender As Object, e As EventArgs) Handles mnuItem_ClearContents.Click
         Dim Rng As Excel.Range
-        Rng = XL.Selection
         Dim RngType
-        RngType = TypeName(Rng)
+        RngType = TypeName(XL.Selection)
         If RngType <> "Range" Then Exit Sub
+        Rng = XL.Selection
         ' Removes values and formulas but keeps cell formatting.
         Rng.ClearContents()
     End Sub
