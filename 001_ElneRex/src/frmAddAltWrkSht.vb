@@ -11,6 +11,7 @@ Public Class frmAddAltWrkSht
                 optReplaceExisiting.Enabled = False
             Else
                 optReplaceExisiting.Enabled = True
+                cboExistingAltQntsSheets.Enabled = optReplaceExisiting.Checked
 
             End If
 
