@@ -7,23 +7,23 @@ Public Class frmBarLayouts
     'Handles changes to bar placement diagrams based on end user selection.
     '   Handles no changes to values submitted to the Excel spreadsheet.
 
-    Private Sub optEdge_70_CheckedChanged(sender As Object, e As EventArgs) Handles optEdge_70.CheckedChanged
+    Private Sub optEdge_70_CheckedChanged(sender As Object, e As EventArgs) Handles optEdge_70.CheckedChanged, optEdge_70.Click
         ' This runs when the option is unchecked as well as checked, since Checked is not tested.
         picBarLayouts.Image = My.Resources.BarLayouts_Edge_70
         picBarLayouts.SizeMode = PictureBoxSizeMode.StretchImage
     End Sub
 
-    Private Sub optEdge_80_CheckedChanged(sender As Object, e As EventArgs) Handles optEdge_80.CheckedChanged
+    Private Sub optEdge_80_CheckedChanged(sender As Object, e As EventArgs) Handles optEdge_80.CheckedChanged, optEdge_80.Click
         picBarLayouts.Image = My.Resources.BarLayouts_Edge_80
         picBarLayouts.SizeMode = PictureBoxSizeMode.StretchImage
     End Sub
 
-    Private Sub optEdge_90_100_CheckedChanged(sender As Object, e As EventArgs) Handles optEdge_90_100.CheckedChanged
+    Private Sub optEdge_90_100_CheckedChanged(sender As Object, e As EventArgs) Handles optEdge_90_100.CheckedChanged, optEdge_90_100.Click
         picBarLayouts.Image = My.Resources.BarLayouts_Edge_90_110
         picBarLayouts.SizeMode = PictureBoxSizeMode.StretchImage
     End Sub
 
-    Private Sub optEdge_110_150_CheckedChanged(sender As Object, e As EventArgs) Handles optEdge_110_150.CheckedChanged
+    Private Sub optEdge_110_150_CheckedChanged(sender As Object, e As EventArgs) Handles optEdge_110_150.CheckedChanged, optEdge_110_150.Click
         picBarLayouts.Image = My.Resources.BarLayouts_Edge_120_150
         picBarLayouts.SizeMode = PictureBoxSizeMode.StretchImage
     End Sub
@@ -32,12 +32,12 @@ Public Class frmBarLayouts
     ''' The designer setting Checked already fires this, after optEdge_70, so this diagram replaces
     ''' the designer's Interior_120_150 image at start.
     ''' </summary>
-    Private Sub optInterior_70_110_CheckedChanged(sender As Object, e As EventArgs) Handles optInterior_70_110.CheckedChanged
+    Private Sub optInterior_70_110_CheckedChanged(sender As Object, e As EventArgs) Handles optInterior_70_110.CheckedChanged, optInterior_70_110.Click
         picBarLayouts.Image = My.Resources.BarLayouts_Interior_70_110
         picBarLayouts.SizeMode = PictureBoxSizeMode.StretchImage
     End Sub
 
-    Private Sub optInterior_120_150_CheckedChanged(sender As Object, e As EventArgs) Handles optInterior_120_150.CheckedChanged
+    Private Sub optInterior_120_150_CheckedChanged(sender As Object, e As EventArgs) Handles optInterior_120_150.CheckedChanged, optInterior_120_150.Click
         picBarLayouts.Image = My.Resources.BarLayouts_Interior_120_150
         picBarLayouts.SizeMode = PictureBoxSizeMode.StretchImage
     End Sub
