@@ -92,7 +92,7 @@ Public Class frmEVTAZO_DesignApps
         SetComboBoxEnabledState()
     End Sub
 
-    Private Sub optSubstructure_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optSubstructure_CheckedChanged(sender As Object, e As EventArgs) Handles optSubstructure.CheckedChanged
         SetComboBoxEnabledState()
     End Sub
 
