@@ -59,7 +59,7 @@ Partial Public Class InteriorStrip
             If BridgeLth <= 110 Then
                 BarNum = rCapacityEnvelopes(4, 2).value : TotalAreaOfSteel = rCapacityEnvelopes(4, 3).value : c = -rCapacityEnvelopes(4, 5).value
             ElseIf BridgeLth >= 120 Then
-                strCamberDim = .Results.Range("TopBars_Abut").Cells(1, 3).value : TotalAreaOfSteel = BarPropertiesClass.Area : BarDia = BarPropertiesClass.Dia
+                strCamberDim = .Results.Range("TopBars_Abut").Cells(1, 3).value : GetBarProps(strCamberDim) : TotalAreaOfSteel = BarPropertiesClass.Area : BarDia = BarPropertiesClass.Dia
                 ' For example, with a depth of 8 and a bar diameter of 0.625 this gives 8 - 2.75 -
                 ' 0.3125 = 4.9375.
                 d_eff = d - 2.75 - BarDia / 2
@@ -108,7 +108,7 @@ Partial Public Class InteriorStrip
             ' subtracting the same cut-off distances from the span length. SpanLth has to be read
             ' before these lines.
             SpanLth = .InteriorStrip.Range("SpanLth_Main").Value : a = a_L : a_L = SpanLth - BarLthObj("Top_MS_A")
-            BarNum = .Results.Range("TopBars_MainSpan").Cells(1, 2).value : BarNum = Strings.Format(BarNum, 0) : TotalAreaOfSteel = BarPropertiesClass.Area : BarDia = BarPropertiesClass.Dia
+            BarNum = .Results.Range("TopBars_MainSpan").Cells(1, 2).value : BarNum = Strings.Format(BarNum, 0) : GetBarProps(BarNum) : TotalAreaOfSteel = BarPropertiesClass.Area : BarDia = BarPropertiesClass.Dia
             d_eff = d - 2.75 - BarDia / 2
             c = -GetPhiMn(18.0, d_eff, TotalAreaOfSteel, 4, 60)
             BarCapacities.Add(GetSegmentCapacity_TopBars(xCoords, MuMinCells, a, a_L, BarNum, TotalAreaOfSteel, c))
