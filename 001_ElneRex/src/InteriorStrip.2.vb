@@ -153,6 +153,11 @@ Partial Public Class InteriorStrip
         GetMaxSpcg_BotBars()
         GetMaxSpcg_TopBars()
         UpdateResultsTab()
+        If Globals.Ribbons.Ribbon1.cboBridgeLths_Interior.Enabled = True Then
+            PopulatePlotSeries(BridgeLth)
+            PopulateCapacityPlots(BarCutOffs)
+            CamberDiagram(BarCutOffs)
+        End If
 
 
         ' Screen updating is switched back on once the limit state change is done.
