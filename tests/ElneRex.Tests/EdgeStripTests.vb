@@ -38,6 +38,8 @@ Public Class EdgeStripTests
         Assert.Equal("N.A.", Cell("tabResults", "Top_LapB"))
         Assert.Equal("Layout 70", Sheet("tabResults").Shapes(1).Name)
         Assert.Equal(28.0, Cell("tabCapPlotSeries", "Bot_MS", 6, 1))
+        ' The end span's top-bar demand is the largest negative moment, as for the other lengths.
+        Assert.Equal(Enumerable.Range(1, 11).Min(Function(i) CDbl(Cell("tabPlotSeries", "MuMin1", i))), CDbl(Cell("tabCapacityEnvelopes", "Series_Top_ES", 1, 6)), 9)
         Dim chart = Sheet("tabMomentEnvelopes").Shapes("Moment Envelopes - STR I - Main Span").Chart
         Assert.Equal("Edge Strip - STR I - Moment Envelopes - 70' Bridge - J40 - Main Span", chart.ChartTitle.Caption)
     End Sub
@@ -45,10 +47,12 @@ Public Class EdgeStripTests
     <Fact>
     Public Sub EachComboRecomputes()
         Dim before = Cell("tabResults", "Bot_MS_E")
+        Dim demand = Cell("tabCapacityEnvelopes", "Series_Bot_MS", 1, 6)
         Ribbon.cboLimitState_Edge.PerformTextChanged("SRV I")
         Assert.Equal(1.0, Cell("tabEdgeStrip", "GammaLL"))
         Assert.Equal("SRV I Limit State", Cell("tabEdgeStrip", "LimitStateHeader"))
         Assert.NotEqual(before, Cell("tabResults", "Bot_MS_E"))
+        Assert.NotEqual(demand, Cell("tabCapacityEnvelopes", "Series_Bot_MS", 1, 6))
 
         Ribbon.cboRdwyWidth_Edge.PerformTextChanged("30")
         Assert.Equal(30.0, Cell("tabEdgeStrip", "RdwyWidth"))

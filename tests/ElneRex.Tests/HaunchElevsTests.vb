@@ -131,6 +131,15 @@ Public Class HaunchElevsTests
         Assert.Equal(4.0, span.Range("I4").Value)
         Assert.Equal(5.0, stirrups.Range("C2").Value)
         Assert.Null(stirrups.Range("C8").Value)
+        ' Back to 6 divisions: the added rows get stirrups again.
+        Using driver As New FormDriver
+            driver.Answer(Of frmAddSpan)(Sub(f)
+                                            f.txtNumDivisions.Text = "6"
+                                            f.btnOK.PerformClick()
+                                        End Sub)
+            pane.btnEditSpan.PerformClick()
+        End Using
+        Assert.Equal(4.5, stirrups.Range("C9").Value)
 
         ' Delete span 1: span 2 and 3 move up and are numbered 1 and 2.
         pane.cboSpanNum.Text = "1"
@@ -143,7 +152,7 @@ Public Class HaunchElevsTests
         Assert.Equal(New Object() {1.0, "C70"}, {span.Range("C2").Value, span.Range("E2").Value})
         Assert.Equal(New Object() {2.0, "B50"}, {span.Range("C3").Value, span.Range("E3").Value})
         Assert.Equal("Span 2", stirrups.Range("B1").Value)
-        Assert.Equal(5.0, stirrups.Range("B2").Value)
+        Assert.Equal(7.0, stirrups.Range("B2").Value)
     End Sub
 
     <Fact>
@@ -165,6 +174,9 @@ Public Class HaunchElevsTests
             driver.AnswerMessage("OK")
             driver.Answer(Of frmAddEditBeamLine)(Sub(f)
                                                     f.txtBeamLineName.Text = "CL"
+                                                    f.chkAuxPGL.Checked = True
+                                                    f.txtAuxOffset.Text = "1"
+                                                    f.txtAuxElevDiff.Text = "0.25"
                                                     f.btnOK.PerformClick()
                                                 End Sub)
             pane.btnAddBeamLine.PerformClick()
@@ -173,6 +185,9 @@ Public Class HaunchElevsTests
         End Using
         Assert.Equal({"Gutter Lt", "Beam 1", "Beam 2", "CL", "Beam 3", "Beam 4", "Gutter Rt"}, Items(pane.cboBeamLine))
         Assert.Equal(New Object() {4.0, "CL", 0.0, 0.02, 2.0}, CType(bl.Range("C5:G5").Value, Object(,)).Cast(Of Object).ToArray())
+        ' The auxiliary PGL offset and elevation difference are kept with it.
+        Assert.Equal(New Object() {1.0, 0.25}, CType(bl.Range("I5:J5").Value, Object(,)).Cast(Of Object).ToArray())
+        Assert.Equal(True, bl.Range("M5").Value)
 
         ' Edit CL: moved to offset 5, it is placed after Beam 3.
         pane.cboBeamLine.SelectedIndex = 3
@@ -366,11 +381,18 @@ Public Class HaunchElevsTests
         Dim host As ExcelHost.ExcelHost = Nothing
         Dim pane = Open(host)
         Dim dc = Sheet(host, "tabDeckCrossSection")
-        ' Beam 2 (offset -3.75, cross slope 0.02), span 1 from 100+00, points every 8 ft. The curve
-        ' runs from VPI 1 (95+00, 100.00) to VPI 3: grades +0.5% and -0.2%, L = 2000 ft.
+        ' Beam 2 (offset -3.75, cross slope 0.02), span 1 from 100+00, points every 8 ft. The curve is
+        ' centred on VPI 2 (105+00) with L = 2000 ft, so it starts at VPI 1 (95+00, 100.00): grades +0.5%
+        ' and -0.2%.
         Dim curve = Function(x As Double) 100 + 0.005 * x - 0.007 * x * x / (2 * 2000) - 3.75 * 0.02
         Assert.Equal(curve(500), dc.Range("E5").Value, 9)
         Assert.Equal(curve(540), dc.Range("E10").Value, 9)
+        ' L = 1000 ft starts the curve at 100+00, on the grade at 102.50.
+        Sheet(host, "tabVertProfile").Range("E6").Value = 1000
+        ShowTab(host, pane, pane.tbpgCrossSections)
+        Choose(pane.cboSpanNum, 0)
+        Assert.Equal(102.5 - 3.75 * 0.02, dc.Range("E5").Value, 9)
+        Assert.Equal(102.5 + 0.005 * 40 - 0.007 * 40 * 40 / (2 * 1000) - 3.75 * 0.02, dc.Range("E10").Value, 9)
         ' With two VPIs the profile is one straight grade.
         Sheet(host, "tabVertProfile").Range("NumVPIs").Value = 2
         ShowTab(host, pane, pane.tbpgCrossSections)

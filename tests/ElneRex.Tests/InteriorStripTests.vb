@@ -57,6 +57,7 @@ Public Class InteriorStripTests
         Assert.Equal(24.0, Cell("tabInteriorStrip", "SlabDepth"))
         Assert.Equal("45.50 (45'-6)", Cell("tabResults", "Bot_ES_C"))
         Assert.Equal("N.A.", Cell("tabResults", "Lap_ES_B"))
+        Assert.Equal("N.A.", Cell("tabResults", "Lap_ES_C"))
         Assert.Equal({"Layout 120 to 150"}, Sheet("tabResults").Shapes.Cast(Of Excel.Shape)().Select(Function(s) s.Name).ToArray())
         Assert.Equal("Fatigue - Top Bars - Interior Strip - 150' Bridge", Cell("tabFatigue", "Header_TopBars"))
         Assert.Equal(59.0, CDbl(Chart("tabCapacityEnvelopes", "Capacity Plot - Top MS").Axes(Excel.XlAxisType.xlCategory).MaximumScale))
@@ -65,6 +66,7 @@ Public Class InteriorStripTests
     <Fact>
     Public Sub LimitStateComboSetsTheLoadFactorsAndRecomputes()
         Dim strCap = Cell("tabIntrmdResults", "Capacities_BotBars", 1, 6)
+        Dim demand = Cell("tabCapacityEnvelopes", "Series_Bot_MS", 1, 6)
         mRibbon.cboLimitState_Interior.PerformTextChanged("SRV I")
         Assert.Equal("SRV I", Cell("tabInteriorStrip", "LimitState"))
         Assert.Equal(1.0, Cell("tabInteriorStrip", "GammaDC"))
@@ -74,6 +76,7 @@ Public Class InteriorStripTests
         Assert.Equal(ist.Range("M_DC").Item(6).Value + ist.Range("M_DW").Item(6).Value + ist.Range("MuPos_LL").Item(6).Value +
                      ist.Range("MuPos_TU").Item(6).Value, CDbl(ps.Range("MuMax1").Item(6).Value), 6)
         Assert.NotEqual(strCap, Cell("tabIntrmdResults", "Capacities_BotBars", 1, 6))
+        Assert.NotEqual(demand, Cell("tabCapacityEnvelopes", "Series_Bot_MS", 1, 6))
         mRibbon.cboLimitState_Interior.PerformTextChanged("STR I")
         Assert.Equal(1.5, Cell("tabInteriorStrip", "GammaDW"))
         Assert.Equal(strCap, Cell("tabIntrmdResults", "Capacities_BotBars", 1, 6))
@@ -198,5 +201,20 @@ Public Class InteriorStripTests
         Assert.Equal(If(ratio < 2, "B", "A"), lap.Item(1, 9).Value)
         Assert.Equal(lap.Item(1, 2).Value * If(ratio < 2, 1.3, 1.0), CDbl(lap.Item(1, 10).Value), 6)
         Assert.Equal(CDbl(lap.Item(1, 10).Value).ToString("0.00"), CStr(Cell("tabResults", "Lap_MS_B")).Substring(0, 4))
+        ' 70 ft: no pier bar, so the adjacent #8 and the lapped #6 both count.
+        Assert.Equal("8,6", lap.Item(1, 3).Value)
+        Assert.Equal(0.79 + 0.44, CDbl(lap.Item(1, 4).Value), 6)
+    End Sub
+
+    <Fact>
+    Public Sub ADayFirstLocaleOpensTheWorkbookToo()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            TestHost.OpenCopy(mHost, "CCS_Interior.xlsx")
+            Assert.True(mRibbon.grpSlabStds_Interior.Visible)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 End Class

@@ -200,6 +200,9 @@ Public Class MasterworksPileBentsTests
         ' FactoredLoads: counts raised to at least 7, 7, 8, 9 piles for 0, 15, 30, 45 deg.
         Dim fl As Excel.Worksheet = wb.Worksheets("FactoredLoads")
         Assert.Equal(New Object() {7.0, 7.0, 8.0, 9.0}, Rounded(fl, "C19:F19"))
+        ' Its load is the 45 deg reaction plus encasement for the piles added at 45 deg alone (6 to 9).
+        Dim encasement = New PileBentReactions.EncasementConcVol().HP_10x57 * 5.0625
+        Assert.Equal(CDbl(res.Range("L22").Value) + 3 * encasement, CDbl(fl.Range("B19").Value), 6)
         Assert.Equal(New Object() {13.0, 13.0, 13.0, 13.0}, Rounded(fl, "C27:F27"))
         Assert.Equal("*Factored Loads And Number Of Piles - Non-Monolithic - 44' Roadway", fl.Range("TableTitle_FctrdLoads").Value)
         Assert.Equal("Pile Spacing - 44' Roadway Width", fl.Range("TableTitle_PileSpcg").Value)
