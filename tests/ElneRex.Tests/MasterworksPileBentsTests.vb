@@ -55,11 +55,11 @@ Public Class MasterworksPileBentsTests
         Assert.Null(eq.Range("A10").Value)
         Assert.False(host.App.ActiveWindow.DisplayGridlines)
 
-        ' Notes: name, then the lines run together, a blank-line paragraph break kept except the last
-        ' one in the note; a one-character note prints as "- -".
+        ' Notes: name, then the lines run together, a blank-line paragraph break kept except a trailing
+        ' one; a one-character note prints as "- -".
         Dim rn As Excel.Worksheet = wb.Worksheets("Reference Notes")
         Assert.Equal(New Object() {2.0, "2403-0100010", "STRUCTURAL CONCRETE (BRIDGE)" & vbLf & "Includes the deck, barrier rails, pier caps and abutments." & vbLf}, Row(rn, 4, 3))
-        Assert.Equal("EXCAVATION, CLASS 20" & vbLf & "Excavation for the abutment footings and wing walls. Paid by the cubic yard of material removed." & vbLf, rn.Range("C3").Value)
+        Assert.Equal("EXCAVATION, CLASS 20" & vbLf & "Excavation for the abutment footings and wing walls. " & vbLf & vbLf & "Paid by the cubic yard of material removed." & vbLf, rn.Range("C3").Value)
         Assert.Equal("PILES, STEEL, HP 10X42" & vbLf & "- -", rn.Range("C7").Value)
         Assert.Equal(7.0, rn.Range("A9").Value)
         Assert.Null(rn.Range("A10").Value)
@@ -200,6 +200,9 @@ Public Class MasterworksPileBentsTests
         ' FactoredLoads: counts raised to at least 7, 7, 8, 9 piles for 0, 15, 30, 45 deg.
         Dim fl As Excel.Worksheet = wb.Worksheets("FactoredLoads")
         Assert.Equal(New Object() {7.0, 7.0, 8.0, 9.0}, Rounded(fl, "C19:F19"))
+        ' Its load is the 45 deg reaction plus encasement for the piles added at 45 deg alone (6 to 9).
+        Dim encasement = New PileBentReactions.EncasementConcVol().HP_10x57 * 5.0625
+        Assert.Equal(CDbl(res.Range("L22").Value) + 3 * encasement, CDbl(fl.Range("B19").Value), 6)
         Assert.Equal(New Object() {13.0, 13.0, 13.0, 13.0}, Rounded(fl, "C27:F27"))
         Assert.Equal("*Factored Loads And Number Of Piles - Non-Monolithic - 44' Roadway", fl.Range("TableTitle_FctrdLoads").Value)
         Assert.Equal("Pile Spacing - 44' Roadway Width", fl.Range("TableTitle_PileSpcg").Value)
