@@ -51,12 +51,12 @@ Partial Public Class InteriorStrip
                     M_SW = DL_MaxDFs.Value2(q, 1) * SW 'ft-kip/ft.(SW = Barrier Weight*MaxDF)
                     M_LL_Pos = M_MinDFs.Value2(q, 1) / X 'ft-kip/ft. (M_LL = Positive Live Load Moment envelope - IM part)
                     M_LL_Neg = M_MaxDFs.Value2(q, 1) / X 'ft-kip/ft. (M_LL = Negative Live Load Moment envelope - IM part)
-                    Neg_Unfact = MaxMoments.Value2(q, 1) 'ft.kip/ft. (Unfactored, undivided, Live Load moment)
-                    Pos_Unfact = MinMoments.Value2(q, 1) 'ft.kip/ft. (Unfactored, undivided, Live Load moment)
+                    Pos_Unfact = MaxMoments.Value2(q, 1) 'ft.kip/ft. (Unfactored, undivided, uniform temperature moment)
+                    Neg_Unfact = MinMoments.Value2(q, 1) 'ft.kip/ft. (Unfactored, undivided, uniform temperature moment)
                     ' The factor 1.25 applies to SDH and 1.75 to live load. The final * bw turns
                     ' the per-foot moment into one for the 1.5 ft strip.
-                    Mu_pos = (M_SDH * 1.25 + M_SW * bw + Neg_Unfact * 1.2 + M_LL_Pos * 1.75) * bw
-                    Mu_neg = (M_SDH * 1.25 + M_SW * bw + Pos_Unfact * 1.2 + M_LL_Neg * 1.75) * bw
+                    Mu_pos = (M_SDH * 1.25 + M_SW * bw + Pos_Unfact * 1.2 + M_LL_Pos * 1.75) * bw
+                    Mu_neg = (M_SDH * 1.25 + M_SW * bw + Neg_Unfact * 1.2 + M_LL_Neg * 1.75) * bw
                     ' The envelope's first column is copied unchanged next to the two moments.
                     DL_Moments.Cells(q, 1).Value = DL_MinDFs.Cells(q, 1).Value
                     DL_Moments.Cells(q, 2).Value = Mu_pos
