@@ -38,7 +38,7 @@ Partial Public Class InteriorStrip
         BridgeLthKey As Integer,
         Xcoord As Double, XBarMin As Double, XBarMax As Double,
         BaseSplice As Double,
-        Scrack As Double, Strans As Double, BarFoo As BarPropertiesClass, BC As FatigueClass,
+        Scrack As Double, Strans As Double, BarProps As BarPropertiesClass, BC As FatigueClass,
         Ast_BarCutOff As Double
 
         BridgeLth = Tab.InteriorStrip.Range("BridgeLth").Value
@@ -140,7 +140,7 @@ Partial Public Class InteriorStrip
                                 ' An entry that is not numeric adds neither a bar nor an area.
                                 If IsNumeric(Bar) Then
                                     Bars_Remaining.Add(Bar)
-                                    BarFoo = GetBarProps(Bar)
+                                    BarProps = GetBarProps(Bar)
                                     Ast_BarCutOff += BarPropertiesClass.Area
                                 End If
                             End If
@@ -158,7 +158,7 @@ Partial Public Class InteriorStrip
                             If Xcoord >= XBarMin And Xcoord <= XBarMax Then
                                 If IsNumeric(Bar) Then
                                     Bars_Remaining.Add(Bar)
-                                    BarFoo = GetBarProps(Bar)
+                                    BarProps = GetBarProps(Bar)
                                     Ast_BarCutOff += BarPropertiesClass.Area
                                 End If
                             End If
@@ -176,7 +176,7 @@ Partial Public Class InteriorStrip
                             If Xcoord >= XBarMin And Xcoord <= XBarMax Then
                                 If IsNumeric(Bar) Then
                                     Bars_Remaining.Add(Bar)
-                                    BarFoo = GetBarProps(Bar)
+                                    BarProps = GetBarProps(Bar)
                                     Ast_BarCutOff += BarPropertiesClass.Area
                                 End If
                             End If
@@ -192,7 +192,7 @@ Partial Public Class InteriorStrip
                             If Xcoord >= XBarMin And Xcoord <= XBarMax Then
                                 If IsNumeric(Bar) Then
                                     Bars_Remaining.Add(Bar)
-                                    BarFoo = GetBarProps(Bar)
+                                    BarProps = GetBarProps(Bar)
                                     Ast_BarCutOff += BarPropertiesClass.Area
                                 End If
                             End If
@@ -211,7 +211,7 @@ Partial Public Class InteriorStrip
                             If Xcoord >= XBarMin And Xcoord <= XBarMax Then
                                 If IsNumeric(Bar) Then
                                     Bars_Remaining.Add(Bar)
-                                    BarFoo = GetBarProps(Bar)
+                                    BarProps = GetBarProps(Bar)
                                     Ast_BarCutOff += BarPropertiesClass.Area
                                 End If
                             End If
@@ -267,8 +267,8 @@ Partial Public Class InteriorStrip
             For y = 1 To BC.Bars.Count
                 Bar = BC.Bars(y - 1)
                 If IsNumeric(Bar) Then
-                    BarFoo = GetBarProps(Bar)
-                    thick = BarFoo.Dia
+                    BarProps = GetBarProps(Bar)
+                    thick = BarProps.Dia
                     If thick > MaxBar Then MaxBar = thick
                 End If
             Next
