@@ -709,10 +709,10 @@ Public Class Masterworks
                 Dim Note = CType(EstItem.ItemNote, String)
                 ' Character 160 is replaced with an ordinary space before the note is split and
                 ' tested.
-                Dim bslsh = Chr(160)
-                Dim Backslash = InStr(Note, bslsh)
+                Dim NoBreakSpace = Chr(160)
+                Dim NoBreakSpaceAt = InStr(Note, NoBreakSpace)
 
-                If Backslash > 0 Then Note = Replace(Note, bslsh, vbSpace)
+                If NoBreakSpaceAt > 0 Then Note = Replace(Note, NoBreakSpace, vbSpace)
                 Dim RngCell As Range = .Cells(Lrow, 3)
                 ' A one-character note or "- -" is printed as the name followed by "- -".
                 If Len(Note) = 1 Or Note = "- -" Then
