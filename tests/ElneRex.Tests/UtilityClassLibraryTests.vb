@@ -1,7 +1,7 @@
 Imports UtilityClassLibrary
 Imports ID = UtilityClassLibrary.FindIntersectionClass.IntersectionResultsID
 
-''' <summary>002_UtilityClassLibrary's public calls, as a caller makes them.</summary>
+''' <summary>UtilityClassLibrary's public calls, as a caller makes them.</summary>
 Public Class UtilityClassLibraryTests
 
     Private Shared Function P(x As Double, y As Double) As CoordsClass

@@ -1,5 +1,5 @@
 ' Makes the workbooks the add-in recognises, in their plainest working form, into the folder above:
-'   dotnet run --project 001_ElneRex/workbooks/generator [kind ...]
+'   dotnet run --project ElneRex/workbooks/generator [kind ...]
 ' Each kind is a Sub in its own file, registered in Kinds below. ClosedXML writes the cells, names and
 ' properties; Finish adds what it can't (each sheet's CodeName, named charts).
 Imports DocumentFormat.OpenXml
