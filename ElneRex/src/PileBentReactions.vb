@@ -79,27 +79,11 @@ Public Class PileBentReactions
         End With
     End Sub
     ''' <summary>
-    ''' Toggles visibility. The combos are reloaded from the Results cells of the activated pile
-    ''' bent workbook.
+    ''' Does what opening does: toggles visibility and reloads the combos from the Results cells
+    ''' of the activated pile bent workbook.
     ''' </summary>
     Private Sub WorkbookActivate(ByVal ActiveWorkbook As Excel.Workbook)
-        Dim IsPileBentWb As Boolean
-        Dim Props As New GetCustomDocumentProperties()
-        With Globals.Ribbons.Ribbon1
-            If Props.WorkbookID = "Pile Bents" Then IsPileBentWb = True
-            If IsPileBentWb = True Then
-                .grpSlabStds_PileBents.Visible = True
-                For Each res As Excel.Worksheet In ActiveWorkbook.Sheets
-                    If res.CodeName = "Results" Then
-                        .cboUpdate_RdwyWidth.Text = res.Range("RdwyWidth").Value
-                        .cboUpdate_CapType.Text = res.Range("CapType").Value
-                        Exit For
-                    End If
-                Next
-            Else
-                .grpSlabStds_PileBents.Visible = False
-            End If
-        End With
+        WorkbookOpen(ActiveWorkbook)
     End Sub
     ''' <summary>
     ''' Stores the ribbon choices in Results, then recomputes everything from those cells.
