@@ -93,7 +93,6 @@ Public Class Masterworks
                 Dim MasterWorksSheet = CType(ActiveWorkbook.Sheets(1), Worksheet)
                 If MasterWorksSheet.CustomProperties.Count = 0 Then
                     MasterWorksSheet.CustomProperties.Add(Name:="WorkSheetID", Value:="MasterSheet")
-                    MasterWorksSheet.CustomProperties("WorkSheetID").Value = "MasterSheet"
                 End If
             End If
             If MasterSheetBol = True Then
