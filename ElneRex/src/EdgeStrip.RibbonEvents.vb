@@ -216,8 +216,7 @@ Partial Public Class EdgeStrip
         GetMaxSpcg_BotBars()
         GetMaxSpcg_TopBars()
         UpdateResultsTab()
-        Dim MyRibbon As BridgeToolsRibbon = Globals.Ribbons.Ribbon1
-        If MyRibbon.cboBridgeLths_Edge.Enabled = True Then
+        If Globals.Ribbons.Ribbon1.cboBridgeLths_Edge.Enabled = True Then
             GetCapacityEnvelopes(BarLths)
         End If
         XL.ScreenUpdating = True
