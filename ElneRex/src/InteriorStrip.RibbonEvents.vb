@@ -277,6 +277,7 @@ Partial Public Class InteriorStrip
                     .BarNum = BarNum
                     .BarSpcg = BarSpcg
                 End With
+                BarDev = DevelopmentLth.DevLth(DevLthParameters) / 12
                 DevLth = BarExtensionLth(d, BarProperties.Dia, SpanLth, BarLocation.Bottom) / 12
                 ' End span bar C runs the whole span. It gets no cutoff search and no TheoCutOffs
                 ' entry.
