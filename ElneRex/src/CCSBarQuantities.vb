@@ -491,7 +491,8 @@ Class CCSBarQuantities
         MinFracDiff = 0.125
         ' Each whole inch from 0 to 12 is checked in turn against the fixed value FracLth. A value
         ' within 1/8 inch of a whole inch snaps to it; any other value between two whole inches
-        ' rounds up. Example: 8.995 ft is 11.94 in, which snaps to 12 and carries to 9'-0".
+        ' rounds up, and 12 carries to the next foot. Example: 8.995 ft is 11.94 in, which snaps
+        ' to 12 and carries to 9'-0"; 8.96 ft is 11.52 in, which rounds up to 12, also 9'-0".
         For cntr = 0 To 12
             FracLthMin = (Math.Abs(FracLth - cntr))
             If FracLthMin < MinFracDiff Then
@@ -505,6 +506,7 @@ Class CCSBarQuantities
                 inch = cntr + 1
             End If
         Next
+        If inch = 12 Then ft = ft + 1 : inch = 0
 
         Return ft & "'" & "-" & inch & """"
     End Function

@@ -147,9 +147,9 @@ Public Class BarQuantitiesTests
         Next
         Dim ws As Excel.Worksheet = wb.Worksheets("Bridge Lth 90")
         ws.Activate()
-        ' d2 made a closed stirrup with legs 2, 1.5, 2 and 1 ft.
+        ' d2 made a closed stirrup with legs 2, 1.5, 2 and 0.96 ft.
         ws.Range("U30").Value = "Closed Stirrup / Type 7"
-        ws.Range("AA30").Value = 1
+        ws.Range("AA30").Value = 0.96
         Globals.Ribbons.Ribbon1.btnCCStds_UpdateCurrentBridge.PerformClick()
 
         ' The 90' columns of the strip summaries are copied: interior Bot ES A "21.02 (21'-1)", edge Bot ES E
@@ -167,7 +167,8 @@ Public Class BarQuantitiesTests
         ' Transverse bars keep their own legs per skew; a "-" count prints "-".
         Assert.Equal(New Object() {"5c1", 83.0, "61'-1""", 5288.0}, Bar(ws, 27, 45))
         Assert.Equal(New Object() {"5c2", "-", "-", "-"}, Bar(ws, 28, 45))
-        ' A closed stirrup has four legs, 1 and 2 twice: 2 x 2 + 2 x 1.5 + 2 + 1 = 10'-0"; 6 x 10 x 0.668 = 40.1 -> 41.
+        ' A closed stirrup has four legs, 1 and 2 twice: 2 x 2 + 2 x 1.5 + 2 + 0.96 = 9.96 ft, whose 11.52 in round up
+        ' to 12 and carry to 10'-0"; 6 x 10 x 0.668 = 40.1 -> 41.
         Assert.Equal(New Object() {"4d2", 6.0, "10'-0""", 41.0}, Bar(ws, 30))
         ' The copied sizes (interior Bot ES A #9, edge top end span #5 at 90') are the a / b sizes used above.
         Assert.Equal(9.0, wb.Worksheets("Bar Sizes").Range("C7").Value)
