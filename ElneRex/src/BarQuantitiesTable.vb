@@ -392,7 +392,7 @@ Public Class BarQuantitiesTable
         WB.Unprotect(Password)
         WB.ActiveSheet.Copy(After:=XL.ActiveWorkbook.ActiveSheet)
         ' After Copy, the new sheet is the active one, so the tab color goes on the copy.
-        WB.ActiveSheet.Tab.Color = System.Drawing.Color.OrangeRed
+        WB.ActiveSheet.Tab.Color = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.OrangeRed)
         WB.Protect(Password)
     End Sub
     Private Sub btnBarList_DeleteWorksheet_Click(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)

@@ -308,7 +308,7 @@ Partial Public Class StakingCoordsTaskPane
             .Value = Alignment_ID
             .HorizontalAlignment = XlConst.xlLeft
             .Font.Bold = True
-            .Font.Color = Drawing.Color.Blue
+            .Font.Color = Drawing.ColorTranslator.ToOle(Drawing.Color.Blue)
         End With
 
         WkSht.Range("C2:Q2").BorderAround2(XlLineStyle.xlContinuous)

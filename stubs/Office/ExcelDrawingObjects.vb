@@ -27,11 +27,11 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
         Public Property Color As Object
             Get
-                Return mSheet.XL.TabColor.Color
+                Return System.Drawing.ColorTranslator.ToOle(mSheet.XL.TabColor.Color)
             End Get
             Set(value As Object)
-                mSheet.XL.TabColor = If(TypeOf value Is System.Drawing.Color, XLColor.FromColor(CType(value, System.Drawing.Color)),
-                                        XLColor.FromColor(System.Drawing.ColorTranslator.FromOle(CInt(value))))
+                ' Excel takes an OLE colour number here; anything else fails, as through COM.
+                mSheet.XL.TabColor = XLColor.FromColor(System.Drawing.ColorTranslator.FromOle(CInt(value)))
             End Set
         End Property
     End Class

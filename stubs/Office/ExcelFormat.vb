@@ -113,7 +113,7 @@ Namespace Microsoft.Office.Interop.Excel
     Friend Module ColorConvert
         ''' <summary>Excel colours are BGR integers (RGB(r, g, b) = r + 256 g + 65536 b).</summary>
         Function ToXL(color As Object) As XLColor
-            ' A System.Drawing.Color is passed to Excel as its OLE colour, as COM interop does.
+            ' The stand-in also takes a System.Drawing.Color, as its OLE colour.
             If TypeOf color Is System.Drawing.Color Then color = System.Drawing.ColorTranslator.ToOle(CType(color, System.Drawing.Color))
             Dim n = CLng(color)
             Return XLColor.FromArgb(CInt(n And &HFF), CInt((n >> 8) And &HFF), CInt((n >> 16) And &HFF))

@@ -75,7 +75,7 @@ Public Class BarQuantitiesTests
         Dim copy As Excel.Worksheet = host.App.ActiveSheet
         Assert.Equal(3, wb.Worksheets.Count)
         Assert.StartsWith("tabBarList", copy.CodeName)
-        Assert.Equal(Drawing.Color.OrangeRed.ToArgb(), CType(copy.Tab.Color, Drawing.Color).ToArgb())
+        Assert.Equal(Drawing.ColorTranslator.ToOle(Drawing.Color.OrangeRed), CInt(copy.Tab.Color))
         Assert.True(wb.ProtectStructure)
 
         Using driver As New FormDriver
