@@ -40,23 +40,26 @@ Friend Class DevelopmentLthCalculator
       Dim ActiveSheet As Worksheet = XL.ActiveWorkbook.ActiveSheet
       ' Events are off so these cell writes do not raise SheetChanged and recompute a second time.
       Globals.ThisAddIn.Application.EnableEvents = False
-      ' Any text other than exactly "Yes" counts as uncoated, and anything but "Top" as Bottom.
-      If .cboEpoxyCoated.Text = "Yes" Then
-        Epoxy = True
-        ActiveSheet.Range("EpoxyCoated").Value = "Yes"
-      Else
-        Epoxy = False
-        ActiveSheet.Range("EpoxyCoated").Value = "No"
-      End If
-      If .cboTopOrBot.Text = "Top" Then
-        BarLoc = BarLocationEnum.Top
-        ActiveSheet.Range("BarLocation").Value = "Top"
-      Else
-        BarLoc = BarLocationEnum.Bottom
-        ActiveSheet.Range("BarLocation").Value = "Bottom"
-      End If
-      UpdateResults(ActiveSheet, Epoxy, BarLoc)
-      Globals.ThisAddIn.Application.EnableEvents = True
+      Try
+        ' Any text other than exactly "Yes" counts as uncoated, and anything but "Top" as Bottom.
+        If .cboEpoxyCoated.Text = "Yes" Then
+          Epoxy = True
+          ActiveSheet.Range("EpoxyCoated").Value = "Yes"
+        Else
+          Epoxy = False
+          ActiveSheet.Range("EpoxyCoated").Value = "No"
+        End If
+        If .cboTopOrBot.Text = "Top" Then
+          BarLoc = BarLocationEnum.Top
+          ActiveSheet.Range("BarLocation").Value = "Top"
+        Else
+          BarLoc = BarLocationEnum.Bottom
+          ActiveSheet.Range("BarLocation").Value = "Bottom"
+        End If
+        UpdateResults(ActiveSheet, Epoxy, BarLoc)
+      Finally
+        Globals.ThisAddIn.Application.EnableEvents = True
+      End Try
     End With
   End Sub
 

@@ -134,6 +134,13 @@ Public Class EdgeStripTests
         Assert.Equal(2.34, CDbl(Cell("tabDevLth", "Results", 2)), 3)
         dev.Range("UserInput").Item(3, 1).Value = 12
         Assert.Equal(1.8, CDbl(Cell("tabDevLth", "LapLth", 2)), 3)
+        ' A recompute that fails on a text f'c still turns events back on, so the mended cell recomputes
+        ' (a coated bottom bar again, as the combo chose).
+        Dim fc = dev.Range("UserInput").Item(1, 1), good = fc.Value
+        Assert.ThrowsAny(Of Exception)(Sub() fc.Value = "four")
+        Assert.ThrowsAny(Of Exception)(Sub() Ribbon.cboTopOrBot.PerformTextChanged("Bottom"))
+        fc.Value = good
+        Assert.Equal(2.25, CDbl(Cell("tabDevLth", "LapLth", 2)), 3)
 
         Sheet("tabEdgeStrip").Activate()
         Assert.False(Ribbon.grpDevelopmentLth.Visible)
