@@ -356,7 +356,7 @@ Public Class BarQuantitiesTable
                     Dim rg = GetRange(rgAnchor_BarList.Offset(1, 5), NewNumRows, 1) 'BarList
                     Dim TotalRows = rg.Rows.Count, RowTotal
                     For N = 1 To TotalRows
-                        RowTotal += rg.Value2(N, 1)
+                        RowTotal += rg.Cells(N, 1).Value2
                     Next
                     .Range("AnchorCell_SubTotal").Value = RowTotal
                 End If
@@ -374,7 +374,7 @@ Public Class BarQuantitiesTable
                 Next
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "Contoso Bridge Tools", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 XL.EnableEvents = True : XL.ScreenUpdating = True
             End Try
@@ -543,7 +543,7 @@ Public Class BarQuantitiesTable
             WS.Range("A1").Select()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Contoso Bridge Tools", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             XL.Application.ScreenUpdating = True
             XL.Application.EnableEvents = True

@@ -137,7 +137,8 @@ Class CCSBarQuantities
             frmProgress.Hide()
             frmProgress.Close()
         Catch ex As Exception
-
+            frmProgress.Close()
+            MessageBox.Show(ex.Message, "Contoso Bridge Tools", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Restores screen updating even when an update throws.
             XL.ScreenUpdating = True
@@ -364,6 +365,7 @@ Class CCSBarQuantities
             Next SkewAngle
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Contoso Bridge Tools", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             XL.Application.EnableEvents = True
             XL.ScreenUpdating = True

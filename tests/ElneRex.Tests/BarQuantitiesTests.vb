@@ -30,6 +30,12 @@ Public Class BarQuantitiesTests
         Assert.Equal(New Object() {"5d1", 12.0, "9'-6""", 119.0}, Row(ws, 9))
         Assert.Equal(New Object() {"4s1", 30.0, "8'-3""", 166.0}, Row(ws, 10))
         Assert.Equal(2090.0, ws.Range("AnchorCell_SubTotal").Value)
+        ' A length typed as feet and inches stops the update, and the user is told.
+        ws.Range("O6").Value = "30'-6"""
+        Using driver As New FormDriver
+            Globals.Ribbons.Ribbon1.btnBarListTable_Update.PerformClick()
+            Assert.Contains("30'-6", driver.Messages.Single())
+        End Using
     End Sub
 
     <Fact>
@@ -63,6 +69,14 @@ Public Class BarQuantitiesTests
         Assert.Equal("$G$9", ws.Range("AnchorCell_SubTotal").Address())
         Assert.Equal(764.0 + 827.0 + 214.0, ws.Range("G9").Value)
         Assert.Null(ws.Range("I9").Value)
+        ' Down to one row, whose single weight cell is the subtotal.
+        host.App.InputBoxHandler = Function(p, t, d) "1"
+        Using driver As New FormDriver
+            driver.AnswerMessage("OK")
+            rib.btnBarList_EditNumRows.PerformClick()
+            Assert.Single(driver.Messages)
+        End Using
+        Assert.Equal(764.0, ws.Range("G7").Value)
     End Sub
 
     <Fact>
@@ -199,6 +213,13 @@ Public Class BarQuantitiesTests
             Assert.NotNull(ws.Range("G6").Value)
             Assert.Equal(Microsoft.Office.Core.MsoShapeType.msoGroup, ws.Shapes.Item(1).Type)
         Next
+        ' A shape typed without its type fails on the first length: both updates say so and the progress form closes.
+        wb.Worksheets("Bridge Lth 70").Range("U6").Value = "Straight"
+        Using driver As New FormDriver
+            Globals.Ribbons.Ribbon1.btnCCStds_UpdateAllBridges.PerformClick()
+            Assert.Equal(2, driver.Messages.Count)
+        End Using
+        Assert.False(Application.OpenForms.OfType(Of frmProgressUpdate).Any())
     End Sub
 
     <Fact>
