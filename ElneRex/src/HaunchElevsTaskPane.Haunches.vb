@@ -268,7 +268,7 @@ Partial Public Class HaunchElevsTaskPane
 
         With Results
             .CamberAfterLosses = Camber
-            .ImmediateDefl = ImmediateDefl
+            .ImmediateDefl = CombImmedDefl
             .PlasticDefl = PlasticDefl
             .wDL = ObservedFramingFactor
         End With

@@ -245,6 +245,8 @@ Public Class HaunchElevsTests
         ' rise of the crest curve over the chord (0.033 in).
         Assert.Equal(1.25, hs.Range("K10").Value, 6)
         Assert.Equal(0.544, hs.Range("K15").Value, 3)
+        ' The immediate deflection shown takes the end span's 75% of the plastic one and the spacing (C80, 7.5 of 9).
+        Assert.Equal((0.89 + 0.75 * 0.3) * 7.5 / 9, hs.Range("ImmediateDefl").Value, 6)
         With hs.ChartObjects("Haunch Thickness").Chart.SeriesCollection(1)
             Assert.Equal("$K$10:$K$20", .Values.Address)
             Assert.Equal("$C$10:$C$20", .XValues.Address)
