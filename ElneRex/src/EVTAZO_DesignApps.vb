@@ -68,7 +68,7 @@ Public Class EVTAZO_DesignApps
                 Case "Pier BR CE"
                     WorkbookPath = "https://bridge-files.example/bridge/programs/Lrfd%20Pier%20BR%20CE.xlsb"
                 Case "Pier WA IC"
-                    WorkbookPath = "https://bridge-files.example/bridge/programs/Lrfd%20Pier%20WS%20WL%208th%20Edition.xlsb"
+                    WorkbookPath = "https://bridge-files.example/bridge/programs/Lrfd%20Pier%20WA%20IC.xlsb"
                 Case "Pier WS WL"
                     WorkbookPath = "https://bridge-files.example/bridge/programs/Lrfd%20Pier%20WS%20WL%208th%20Edition.xlsb"
                 Case "Pier WS WL All Angles"
