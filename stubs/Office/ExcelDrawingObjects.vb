@@ -27,11 +27,11 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
         Public Property Color As Object
             Get
-                Return System.Drawing.ColorTranslator.ToOle(mSheet.XL.TabColor.Color)
+                Return FromXL(mSheet.XL.TabColor)
             End Get
             Set(value As Object)
                 ' Excel takes an OLE colour number here; anything else fails, as through COM.
-                mSheet.XL.TabColor = XLColor.FromColor(System.Drawing.ColorTranslator.FromOle(CInt(value)))
+                mSheet.XL.TabColor = ToXL(CInt(value))
             End Set
         End Property
     End Class
